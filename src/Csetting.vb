@@ -127,6 +127,14 @@ Module Csetting
         AF.LEnglish.Visible = BL
         AF.LChinese.Visible = BL
     End Sub
+    '机型菜单: 每个机型名称一项
+    Public Sub ModelMenu_set()
+        AF.ModelMenuitem.DropDownItems.Clear()
+        For Each S As String In ModelList
+            If S = "" Then Continue For
+            AddHandler AF.ModelMenuitem.DropDownItems.Add(S).Click, AddressOf OPENMenuitem_click
+        Next
+    End Sub
     Private Sub OPENMenuitem_click(sender As System.Object, e As System.EventArgs)
         Dim CMDD As String
         CMDD = sender.text

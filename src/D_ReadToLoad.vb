@@ -73,7 +73,7 @@ Module D_ReadToLoad
         Select Case AF.TC.SelectedTab.Text
             Case LangStr(11)
                 AF1setup()
-            Case LangStr(29)
+            Case LangStr(12)
                 AF2setup()
             Case LangStr(28)
                 AF3setup()

@@ -473,7 +473,7 @@ LoopNext:
             For AD = 0 To 68
                 DataE7(j, AD) = D(P + AD)
             Next
-            d0 = SC.RR02(P + 1)  '长度
+            d0 = D(P + 1)  '长度
             E7nn(j) = d0
             ' A key type outside 1 to 3 is forced to 1, both in E7KTY and in the caller's buffer
             ' D.

@@ -47,6 +47,20 @@ Module SC
 	Public WW05((2 ^ 11) - 1) As Byte             'WW05 2K字节
 	Public WW06((2 ^ 12) - 1) As Byte             'WW06 4K字节
 	Public WW07((2 ^ 11) - 1) As Byte             'WW07 2K字节
-	Public WW08((2 ^ 14) - 1) As Byte             'WW08 16K
-	Public WWML((2 ^ 14) - 1) As Byte             'WWML 16K
+	Public WW08(16 + 256 * 72 - 1) As Byte        'WW08 256 信道 x 72
+	Public WWML(16 + 32 * 516 - 1) As Byte        'WWML 32 短信 x 516
+	Public WW03(50) As Byte                       'WW03 DMR基本设置
+	Public WW0A(52) As Byte                       'WW0A 提示音
+	Public WWKL(42) As Byte                       'WWKL 一键通 6 x 4
+	'读频缓存, 大小见 D_ReadToLoad.RRclear
+	Public RR01(), RR02(), RR03(), RR04(), RR05(), RR06(), RR07(), RR0A(), RRFF(), RR32(), RRKL(), RRML() As Byte
+	Public RR08(16 + 256 * 72 - 1) As Byte
+	Public Const SC断开 As Byte = &H26            '连接断开
+	'按键功能码表, 第 KeyNoneIndex 项为 无
+	Public BSK1S() As Byte = {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 0}
+	Public BSK1L() As Byte = BSK1S.Clone()
+	Public BSK2S() As Byte = BSK1S.Clone()
+	Public BSK2L() As Byte = BSK1S.Clone()
+	Public BTKS() As Byte = BSK1S.Clone()
+	Public BTKL() As Byte = BSK1S.Clone()
 End Module

@@ -151,7 +151,7 @@ Module Uart3
         ' untouched.
         If ComListn = 0 Then
             If TVDebug Then DSTFF(TVDebug, True, "查无可用端口!" & temp, 0)
-
+            Com可用清单n = 0
             Exit Sub
         End If
         temp = 0
