@@ -93,7 +93,7 @@ Module Link
     End Function
     '对讲机的读写频密码 (D 为基址 15 的区 02), 启用时由 AFMA 询问
     Function PasswordCheck(D() As Byte) As Boolean
-        If (D(P2PwdEn - 1) And 1) = 0 Then Return True
+        If D(P2PwdEn - 1) <> 1 Then Return True
         AFMA.ShowDialog()
         If Password <> "" And Password = Data_Chr(D, P2RWPwd - 1, P2RWPwd + 6) Then Return True
         MsgBox.FormMsgBox(LangStr(500), 213, LangStr(69) & " NG")
@@ -131,7 +131,8 @@ Module Link
         Next
         ConnClose(Twait, "")
         ComCloseD(TVDebug)
-        If Not CheckReadTo成员数组E0(TVDebug, Errn) Or Not DtoE4_check(RR04, -1, TVDebug) Then
+        CheckReadTo成员数组E0(TVDebug, Errn)     '区域检查只记录 (空区域的列号为 FFFF)
+        If Not DtoE4_check(RR04, -1, TVDebug) Then
             MsgBox.FormMsgBox(LangStr(500), 213, LangStr(141) & " NG")
             Return False
         End If
