@@ -1,0 +1,66 @@
+Public Class MainTests
+    '语言: 菜单选英文再选中文, 菜单、树、已开页面与对话框随之改变, 选择存入 Setting.ini
+    <Fact>
+    Public Sub LanguageMenuChangesTextsAndIsKept()
+        UI(Sub()
+               Dim M = Global.Valredex.My.MyProject.Forms
+               M.AF.PageOpen(M.AFE4联系人, 23)
+               M.AF.LEnglish.PerformClick()
+               Assert.Equal("File", M.AF.FileMenu.Text)
+               Assert.Equal(LS(1, 23), M.AF.TC.SelectedTab.Text)
+               Assert.Equal(LS(1, 307), M.AFE4联系人.BNAdd.Text)
+               Assert.Equal(LS(1, 141), M.AF读频.Text)
+               M.AF.LChinese.PerformClick()
+               Assert.Equal(LS(0, 1), M.AF.FileMenu.Text)
+               Assert.Equal(LS(0, 11), M.AF.TreeView1.Nodes(0).Nodes(0).Text)
+               Assert.Equal(LS(0, 23), M.AF.TC.SelectedTab.Text)
+               Assert.Contains("Language = Chinese", System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
+               LangCode = 1 : SettingINI()
+               Assert.Equal(0, LangCode)
+               Assert.True(M.AF.LChinese.Checked)
+               M.AF.LEnglish.PerformClick()
+           End Sub)
+    End Sub
+
+    '串口: 读频对话框中选的串口显示在四个列表中, 存入 Setting.ini, 再次启动时用于 SerialPort1
+    <Fact>
+    Public Sub PortChosenInReadDialogIsKept()
+        UI(Sub()
+               Dim M = Global.Valredex.My.MyProject.Forms
+               Com可用清单(1) = "COM3" : Com可用清单(2) = "COM7" : Com可用清单n = 2 : ComListn = 2
+               ComList_seta(0)
+               M.AF读频.CBcomlist.SelectedIndex = 1
+               Assert.Equal("COM7", M.AFcom.LTcom.SelectedItem)
+               Assert.Equal("COM7", M.AF写频.CBcomlist.SelectedItem)
+               Assert.Equal("COM7", M.AFISP.CBcomlist.SelectedItem)
+               Assert.Contains("Comport = COM7", System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
+               ComportINI = "" : SettingINI()
+               Assert.Equal("COM7", ComportINI)
+               Comname_set("COM3")
+           End Sub)
+    End Sub
+
+    '文件: 新建, 改信道名, 保存, 再新建, 打开后显示改过的名称; 有坏行的文件被拒绝并提示, 数据不变
+    <Fact>
+    Public Sub SaveAndOpenKeepAChange()
+        UI(Sub()
+               Dim F As String = System.IO.Path.GetTempFileName()
+               CodeplugNew()
+               CHname(CHDI(0)) = "Saved name"
+               Assert.True(CodeplugSave(F))
+               CodeplugNew()
+               Assert.Equal("DChannel 1", CHname(CHDI(0)))
+               Assert.True(CodeplugOpen(F))
+               Assert.Equal("Saved name", CHname(CHDI(0)))
+               Assert.Equal("Saved name", Global.Valredex.My.MyProject.Forms.AF6数字信道1.DGV1(1, 0).Value)
+               Dim L As New List(Of String)(System.IO.File.ReadAllLines(F))
+               L.Insert(3, "08CH02 12 3X")
+               System.IO.File.WriteAllLines(F, L)
+               CodeplugNew()
+               AutoClose()
+               Assert.False(CodeplugOpen(F))
+               Assert.Single(Messages)
+               Assert.Equal("DChannel 1", CHname(CHDI(0)))
+           End Sub)
+    End Sub
+End Class
