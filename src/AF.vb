@@ -27,7 +27,8 @@ Public Class AF
         MenuStrip1.Items.AddRange({FileMenu, Setting, MenuProg, ToolMenu, ModelMenuitem, HelpMenu})
         ToolStrip1.Items.AddRange({NewToolStrip, OpenToolStripButton, SaveToolStripButton, ToolStrip读频, ToolStrip写频})
         Toolchinese.Text = "中文" : ToolEnglish.Text = "English"
-        ContextForm.Items.Add("") : ContextForm.Items.Add("")
+        AddHandler ContextForm.Items.Add("").Click, AddressOf TabClose
+        AddHandler ContextForm.Items.Add("").Click, AddressOf TabCloseOther
         TC.ContextMenuStrip = ContextForm
         TreeView1.Dock = DockStyle.Left : TreeView1.Width = 200
         TC.Dock = DockStyle.Fill
@@ -60,13 +61,13 @@ Public Class AF
     Public Sub PageOpen(F As Form, J As Integer)
         Dim I As Integer = TCcheck(LangStr(J))
         If I < 0 Then
+            EUfreq_CREAT() : Lang全部刷新()      '关闭后重建的页面
             Dim T As New TabPage(LangStr(J))
             F.TopLevel = False : F.FormBorderStyle = FormBorderStyle.None : F.Dock = DockStyle.Fill
             T.Controls.Add(F)
             TC.TabPages.Add(T)
             F.Show()
             I = TC.TabPages.Count - 1
-            TCTabPages语言index(I) = J
         End If
         TC.SelectedIndex = I
         Read后界面更新()
@@ -74,8 +75,11 @@ Public Class AF
 
     Private Sub TreeView1_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
         TreeView1.SelectedNode = e.Node
+        NodeOpen(e.Node)
+    End Sub
+    '树节点对应的页面
+    Public Sub NodeOpen(N As TreeNode)
         Dim Path As String = ""
-        Dim N As TreeNode = e.Node
         Do While N.Parent IsNot Nothing
             Path = N.Index & Path : N = N.Parent
         Loop
@@ -102,13 +106,10 @@ Public Class AF
         TCremove(TC.SelectedIndex, TCTPcheck(TC.SelectedTab.Text))
     End Sub
     Private Sub TabCloseOther(sender As Object, e As EventArgs) Handles CloseOTHERMenuItem.Click
+        Dim K As TabPage = TC.SelectedTab
         For I As Integer = TC.TabPages.Count - 1 To 0 Step -1
-            If I <> TC.SelectedIndex Then TCremove(I, TCTPcheck(TC.TabPages(I).Text))
+            If TC.TabPages(I) IsNot K Then TCremove(I, TCTPcheck(TC.TabPages(I).Text))
         Next
-    End Sub
-    Private Sub ContextForm_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ContextForm.ItemClicked
-        ContextForm.Close()
-        If ContextForm.Items.IndexOf(e.ClickedItem) = 0 Then TabClose(sender, e) Else TabCloseOther(sender, e)
     End Sub
     Private Sub TC_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TC.SelectedIndexChanged
         If Not Forminit Then Read后界面更新()

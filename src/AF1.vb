@@ -24,6 +24,18 @@ Public Class AF1
     Friend WithEvents TT硬件 As New TextBox
 
     Public Sub New()
-        控件布局(Me, CB对讲机型号, GB1, LBCPS软件版本, LB固件, LB对讲机类型, LB序列号, LB数据文件名, LB最后编程日期, LB机型名称, LB硬件, LB频率范围, LLB固件日期, LLB固件版本, LLB最后编程日期, LLB机型名称, LLB软件版本, LLB频率范围, Label2, TTMcuMode, TT序列号, TT机型名称, TT硬件)
+        控件布局(Me, GB1, CB对讲机型号, LBCPS软件版本, LB固件, LB对讲机类型, LB序列号, LB数据文件名, LB最后编程日期, LB机型名称, LB硬件, LB频率范围, LLB固件日期, LLB固件版本, LLB最后编程日期, LLB机型名称, LLB软件版本, LLB频率范围, Label2, TTMcuMode, TT序列号, TT机型名称, TT硬件)
+        '标签与其值同一行 (值为标签时 控件布局 不成对)
+        Dim L() As Control = {LB机型名称, TT机型名称, LB对讲机类型, TTMcuMode, LB序列号, TT序列号, LB硬件, TT硬件, LB固件, LLB固件版本, Label2, LLB固件日期,
+                LBCPS软件版本, LLB软件版本, LB最后编程日期, LLB最后编程日期, LB频率范围, LLB频率范围, LB数据文件名, CB对讲机型号}
+        For I As Integer = 0 To L.Length - 1 Step 2
+            L(I).SetBounds(8, 40 + I * 14, 155, 24) : L(I + 1).SetBounds(168, 40 + I * 14, 320, 24)
+        Next
+        Label2.Visible = False : LLB机型名称.Visible = False : TT机型名称.ReadOnly = True : TTMcuMode.ReadOnly = True : TT硬件.ReadOnly = True
+    End Sub
+    '序列号: WW01回存写频日期 于保存与写频时存入 WW01
+    Private Sub TT序列号_TextChanged(sender As Object, e As EventArgs) Handles TT序列号.TextChanged
+        If Forminit Then Exit Sub
+        RadioAliasLengthCheck(TT序列号, LangStr(62), WorkAliasLength) : TT序列号.SelectionStart = Len(TT序列号.Text)
     End Sub
 End Class

@@ -26,21 +26,18 @@ Public Class AFE0区域
     Private Sub DGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Forminit Then Exit Sub
         Dim K As Integer = E0P(e.RowIndex)
-        Dim NS As String = 列表改名(DGV, e.RowIndex, E0Namebuf(K), E0Namebuf, E0P, E0num)
-        E0Namebuf(K) = NS
+        E0Namebuf(K) = 列表改名(DGV, e.RowIndex, E0Namebuf(K), E0Namebuf, E0P, E0num)
     End Sub
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Then Exit Sub
-        Dim K As Integer = 空号(E0z)
-        E0Namebuf(K) = 新名称(E0max, E0Namebuf, E0Title, E0z)
-        E0z(K) = 1 : E0Mn(K) = 1 : E0M(K, 0) = If(CHDn > 0, CHDI(0), CHAI(0))
-        E0P(E0num) = K : E0num += 1
+        Dim NS As String = NewName_CheckCH(E0max, E0Namebuf, E0Title, E0z)
+        Dim K As Integer = 列表加入(E0P, E0z, E0num)
+        E0Namebuf(K) = NS : E0Mn(K) = 1 : E0M(K, 0) = If(CHDn > 0, CHDI(0), CHAI(0))
         AFE0setup(True, E0num - 1) : AFE0bnset()
     End Sub
     Private Sub BNdel_Click(sender As Object, e As EventArgs) Handles BNdel.Click
         If Forminit Then Exit Sub
-        E0z(E0P(E0DGV)) = 0
-        列表删除(E0P, E0num, E0DGV)
+        列表移除(E0P, E0z, E0num, E0DGV)
         AFE0setup(True, E0DGV) : AFE0bnset()
     End Sub
     '插入: 选中的可用信道加为成员; 移动: 移除选中的成员

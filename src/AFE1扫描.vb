@@ -37,6 +37,10 @@ Public Class AFE1扫描
         控件布局(Me, DGV, DGVM, DGV3, BNAdd, BNdel, GB1, LBRevertChannel, CB回复信道, LBDesignatedChannel, CB指定信道, LBHangTime, UPHangTime, LBPrioritySweepTimers, UPSweepTime, CKTalkBack, CKNuisanceDelete, CKScanLED, GB优先信道, LBPriority1, LBPCH1, BNPriority1, LBPriority2, LBPCH2, BNPriority2)
         列表布局(Me, DGV, DGVM, DGV3, BNIns, BNMove)
         列表项(CB回复信道, 3)
+        Dim Y As Integer = 256
+        For Each C As Control In {GB优先信道, LBPriority1, LBPCH1, BNPriority1, LBPriority2, LBPCH2, BNPriority2}
+            C.Left = 338 : C.Top = Y : Y += 28
+        Next
     End Sub
 
     '列表表: 选中列表, 改名 (表格中编辑名称, 信道表中同名一并更改)
@@ -53,19 +57,17 @@ Public Class AFE1扫描
     End Sub
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Then Exit Sub
-        Dim K As Integer = 空号(E1z)
-        E1Namebuf(K) = 新名称(E1max, E1Namebuf, E1Title, E1z)
-        E1z(K) = 1 : E1Mn(K) = 1 : E1M(K, 0) = 0
+        Dim NS As String = NewName_CheckCH(E1max, E1Namebuf, E1Title, E1z)
+        Dim K As Integer = 列表加入(E1P, E1z, E1num)
+        E1Namebuf(K) = NS : E1Mn(K) = 1 : E1M(K, 0) = 0
         For M As Integer = D6Pri To D6ScanCfg : Scan(K, M) = 0 : Next
         Scan(K, D6PriSweepTime) = 2 : Scan(K, D6HangTime) = 5
-        E1P(E1num) = K : E1num += 1
         AFE1setup1(True, E1num - 1) : E1BN控件状态更新(E1mbmax)
     End Sub
     '删除列表: 信道的扫描列表号 (数字 58, 模拟 54) 随之重排, 指向被删列表的改为无
     Private Sub BNdel_Click(sender As Object, e As EventArgs) Handles BNdel.Click
         If Forminit Then Exit Sub
-        E1z(E1P(E1DGV)) = 0
-        列表删除(E1P, E1num, E1DGV)
+        列表移除(E1P, E1z, E1num, E1DGV)
         CHDvalueset(58, 1, E1DGV + 1, 0, 0, LangNone)
         CHAvalueset(54, 1, E1DGV + 1, 0, 0, LangNone)
         Forminit = False

@@ -44,38 +44,12 @@ Module D_ReadE0
             If J = N Then G.Rows.Add(CHname(Z))
         Next
     End Sub
-    '第一个空闲的表号 (1 起)
-    Public Function 空号(EZ() As Integer) As Integer
-        Dim K As Integer = 1
-        Do While EZ(K) = 1 : K += 1 : Loop
-        Return K
-    End Function
     ''' <summary>
-    ''' NewName_CheckCH 查 ZZZ(1..255), 标记表要补足 256 项
-    ''' </summary>
-    Public Function 新名称(Max As Integer, Namebuf() As String, TS As String, EZ() As Integer) As String
-        Dim Z(255) As Integer
-        Array.Copy(EZ, Z, EZ.Length)
-        Return NewName_CheckCH(Max, Namebuf, TS, Z)
-    End Function
-    '删去表的第 R 行, 其后各行上移
-    Public Sub 列表删除(EP() As Integer, ByRef N As Integer, R As Integer)
-        For I As Integer = R To N - 2
-            EP(I) = EP(I + 1)
-        Next
-        N -= 1
-        EP(N) = 0
-    End Sub
-    ''' <summary>
-    ''' 表格第 R 行改的名称: 为空, 过长或与他行重名时恢复 OLD; 返回存用的名称
+    ''' 表格第 R 行改的名称: 名称不可用 (空, 过长, 重名) 时恢复 OLD; 返回存用的名称
     ''' </summary>
     Public Function 列表改名(G As DataGridView, R As Integer, OLD As String, Namebuf() As String, EP() As Integer, N As Integer) As String
         Dim NS As String = Trim(G(0, R).Value & "")
-        Dim D(N) As String, L As Integer
-        For I As Integer = 0 To N - 1
-            If I <> R Then D(I) = Namebuf(EP(I))
-        Next
-        If NS = "" OrElse Alias长度检查失败(NS, L, WorkAliasLength * 2, LangStr(368)) OrElse Not NSname_Check(D, NS, N) Then NS = OLD
+        If Not 名称可用(NS, EP, Namebuf, N) Then NS = OLD
         Forminit = True : G(0, R).Value = NS : Forminit = False
         Return NS
     End Function

@@ -289,7 +289,7 @@ Module ZZ_name
         For k1 = 1 To NameMax
             NewName_CheckCH = TS & Trim(Str(k1))
             FF = True
-            For k5 = 1 To 255
+            For k5 = 1 To Math.Min(255, UBound(ZZZ))
                 ' Only Namebuf entries 1 to 255 whose ZZZ flag is 1 count as taken; index 0 is
                 ' never checked.
                 If ZZZ(k5) = 1 Then If Namebuf(k5) = NewName_CheckCH Then FF = False : Exit For

@@ -74,7 +74,7 @@ Module DCHD数字信道
             CH1 = CH(Z, 34)
             CH2 = (CH(Z, 52) And &HF)
             .DGV1(5, I).Value = CH2
-            CH2 = CH1 And &H20
+            CH2 = (CH(Z, 52) And &H20) \ &H20
             .DGV1(6, I).Value = CH2 + 1
             M = CHCheckInt(CH, Z, 48, 0, E4num, "0")
 
@@ -93,7 +93,7 @@ Module DCHD数字信道
             ' The scan list byte indexes E1P directly, with no -1 offset, unlike the contact and
             ' receive group fields.
             M = CHcheckByte(Z, 58, 0, E1num, "0")
-            .DGV1(9, I).Value = E1Namebuf(E1P(M))
+            .DGV1(9, I).Value = If(M > 0, E1Namebuf(E1P(M - 1)), LangStr(1900))
         End With
         Forminit = False
     End Sub
@@ -351,10 +351,10 @@ Module DCHD数字信道
                     .CB发射联系人.SelectedIndex = CX
                 End If
                 CX1 = E4TY(CX) 'ByEntry最低位定义序号类型,0-联系人组,
-                If KC = 0 Then
+                If CX = 0 Then
                     .LBcall.Text = ""
                 Else
-                    .LBcall.Text = LangStr(117 + E4TY(CX))
+                    .LBcall.Text = LangStr(117 + E4TY(E4P(CX - 1)))
                 End If
             Catch ex As Exception
             End Try

@@ -1,0 +1,79 @@
+Public Class AnalogChannelTests
+    Private Function A() As AFCA
+        Return Global.Valredex.My.MyProject.Forms.AFCA
+    End Function
+
+    '页面显示默认数据文件的模拟信道
+    <Fact>
+    Public Sub PageShowsDefaultChannel()
+        UI(Sub()
+               CodeplugNew()
+               Begin().PageOpen(A(), 18)
+               With A()
+                   Assert.Equal("AChannel 1", .DGV(1, 0).Value)
+                   Assert.Equal(446.01875, CDbl(.DGV(2, 0).Value))
+                   Assert.Equal("67.0", .CB亚音解码.Text)
+                   Assert.Equal("67.0", .CB亚音编码.Text)
+                   Assert.Equal("Scan 1", .CB扫描列表A.Text)
+                   Assert.Equal(446.01875D, .UP接收频率.Value)
+                   Assert.False(.TextBoxD.Visible Or .LTRxtone.Visible Or .LTScan.Visible)
+               End With
+           End Sub)
+    End Sub
+
+    '添加信道, 改亚音 (亚音同步), 扫描列表, 只接收; 存档, 新建, 打开后仍在; 删除
+    <Fact>
+    Public Sub AddedChannelEditsSurviveSaveAndOpen()
+        UI(Sub()
+               CodeplugNew()
+               Begin().PageOpen(A(), 18)
+               Dim Path As String = System.IO.Path.GetTempFileName()
+               With A()
+                   .BNadd.PerformClick()
+                   Assert.Equal(2, CHAn)
+                   Assert.Equal("AChannel 2", .TT信道别名.Text)
+                   Assert.False(Forminit)
+                   .Ck亚音同步.Checked = True
+                   .CB亚音解码.SelectedIndex = 3
+                   .CB扫描列表A.SelectedIndex = 1
+                   .CK只接收.Checked = True
+                   .Ck亚音同步.Checked = False
+                   Assert.True(CodeplugSave(Path))
+                   CodeplugNew()
+                   Assert.Equal(1, CHAn)
+                   Assert.True(CodeplugOpen(Path))
+                   .CB信道编号.SelectedIndex = 1
+                   Assert.Equal("AChannel 2", .TT信道别名.Text)
+                   Assert.Equal("71.9", .CB亚音解码.Text)
+                   Assert.Equal("71.9", .CB亚音编码.Text)
+                   Assert.Equal("Scan 1", .DGV(8, 1).Value)
+                   Assert.True(.CK只接收.Checked)
+                   .BNdel.PerformClick()
+                   Assert.Equal(1, CHAn)
+                   Assert.Equal(1, .DGV.Rows.Count)
+                   Assert.Equal("AChannel 1", .TT信道别名.Text)
+               End With
+               CodeplugNew()
+           End Sub)
+    End Sub
+
+    '表格内的编辑控件: 选择后回存并隐藏
+    <Fact>
+    Public Sub GridEditorsStoreAndHide()
+        UI(Sub()
+               CodeplugNew()
+               Begin().PageOpen(A(), 18)
+               With A()
+                   DGVListboxSHow6(.DGV, .LTTxtone, 7, 0, .DGV(7, 0).Value, .LTTxtone.Items.Count, 1)
+                   .LTTxtone.SelectedIndex = 0
+                   Assert.Equal(255, CH(CHAI(0), 60))
+                   Assert.Equal(LangNone, .DGV(7, 0).Value)
+                   DGVListboxSHow(.DGV, .LTScan, 8, 0, .DGV(8, 0).Value)
+                   .LTScan.SelectedIndex = 0
+                   Assert.Equal(0, CH(CHAI(0), 54))
+                   Assert.False(.LTTxtone.Visible Or .LTScan.Visible)
+               End With
+               CodeplugNew()
+           End Sub)
+    End Sub
+End Class
