@@ -137,8 +137,9 @@ Public Class AFCA
     '表格重建时 (第 0 行) 先刷新报警系统与扫描列表
     Private Sub DGV_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles DGV.RowsAdded
         If e.RowIndex > 0 Then Exit Sub
+        Dim BL As Boolean = Forminit
         ComboBox刷新1(CB紧急报警系统, LangNone, EMP, EMNamebuf, EMnum)
-        AScan_listINIT(False) : Forminit = True
+        AScan_listINIT(False) : Forminit = BL
     End Sub
     Private Sub CB信道编号_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB信道编号.SelectedIndexChanged
         If Forminit Then Exit Sub

@@ -217,7 +217,7 @@ Module DCHA模拟信道
             End If
             If BY > 0 Then BY = 1
             .CB信道间隔.SelectedIndex = BY
-            ' Index 0 sets a step of 0.00125 MHz and index 1 sets 0.025 MHz, on both the analog
+            ' Index 0 sets a step of 0.0125 MHz and index 1 sets 0.025 MHz, on both the analog
             ' and the digital forms.
             FreqStepKHZ(BY)
 
@@ -432,7 +432,7 @@ Line10:
     End Function
     'P1 P4   12.5K 25K 步长
     Sub FreqStepKHZ(ByVal BW As Integer)
-        Dim Ii As Double = 0.00125   'MHz
+        Dim Ii As Double = 0.0125   'MHz
         If BW = 1 Then Ii = 0.025
         With AFCA
             .UP接收频率.Increment = Ii

@@ -57,20 +57,24 @@ Public Class AnalogChannelTests
            End Sub)
     End Sub
 
-    '表格内的编辑控件: 选择后回存并隐藏
+    '表格内的编辑控件: 单击单元格打开, 选定后回存并隐藏
     <Fact>
     Public Sub GridEditorsStoreAndHide()
         UI(Sub()
                CodeplugNew()
                Begin().PageOpen(A(), 18)
                With A()
-                   DGVListboxSHow6(.DGV, .LTTxtone, 7, 0, .DGV(7, 0).Value, .LTTxtone.Items.Count, 1)
+                   Dim Click = Sub(C As Integer) GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(.DGV, {New DataGridViewCellEventArgs(C, 0)})
+                   Click(7)
+                   Assert.True(.LTTxtone.Visible)
                    .LTTxtone.SelectedIndex = 0
-                   Assert.Equal(255, CH(CHAI(0), 60))
-                   Assert.Equal(LangNone, .DGV(7, 0).Value)
-                   DGVListboxSHow(.DGV, .LTScan, 8, 0, .DGV(8, 0).Value)
+                   Assert.Equal(255, CH(CHAI(0), 60)) : Assert.Equal(LangNone, .DGV(7, 0).Value)
+                   Click(8)
                    .LTScan.SelectedIndex = 0
                    Assert.Equal(0, CH(CHAI(0), 54))
+                   Click(2)
+                   .UPDrxfreq.Value = 446.19375D
+                   Assert.Equal(446.19375, CHFreqMHz(CHAI(0), 36)) : Assert.Equal(446.19375, .DGV(2, 0).Value)
                    Assert.False(.LTTxtone.Visible Or .LTScan.Visible)
                End With
                CodeplugNew()

@@ -63,4 +63,25 @@ Public Class MainTests
                Assert.Equal("DChannel 1", CHname(CHDI(0)))
            End Sub)
     End Sub
+
+    '机型菜单改机型名; 关于框显示版本; Setting.ini 的 debug = true 打开运行记录
+    <Fact>
+    Public Sub ModelMenuAboutAndDebugLog()
+        UI(Sub()
+               Dim M = Global.Valredex.My.MyProject.Forms
+               M.AF.ModelMenuitem.DropDownItems(0).PerformClick()
+               Assert.Equal(ModelList(0), M.AF.TreeView1.Nodes(0).Text)
+               AutoClose()
+               M.AF.MenuItemAbout.PerformClick()
+               Assert.Equal(ProgVer & " " & ProgDate, M.AFAbout.LB版本.Text)
+               Dim Ini As String = Application.StartupPath & "/Setting.ini"
+               System.IO.File.AppendAllText(Ini, "debug = true" & vbLf)
+               SettingINI()
+               Assert.True(M.AF.ToolRunMess.Visible)
+               CodeplugOpen(Ini & ".none")
+               Assert.Contains(".none", M.AF.ToolRunMess.Text)
+               System.IO.File.WriteAllText(Ini, "[Run]" & vbLf & "Language = English" & vbLf)
+               TVDebug = False : M.AF.ToolRunMess.Visible = False : LangCheck(1)
+           End Sub)
+    End Sub
 End Class

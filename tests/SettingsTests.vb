@@ -2,12 +2,16 @@
 ''' 设置页: 改动经 保存, 新建, 打开 后仍在
 ''' </summary>
 Public Class SettingsTests
+    Implements IDisposable
     Private ReadOnly Fs As Global.Valredex.My.MyProject.MyForms = Global.Valredex.My.MyProject.Forms
     Private Sub SaveNewOpen()
         Dim F As String = System.IO.Path.GetTempFileName()
         Assert.True(CodeplugSave(F))
         Assert.True(CodeplugNew())
         Assert.True(CodeplugOpen(F))
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CodeplugNew()
     End Sub
     Private Sub Person(Form As Object, Handler As String, ParamArray A() As Object)
         Form.GetType().GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, A)
