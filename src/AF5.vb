@@ -64,7 +64,7 @@ Public Class AF5
     '新报警系统: 默认文件中 DigiSys1 的设置
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Or EMnum >= EMmax Then Exit Sub
-        Dim NS As String = 新名称(EMmax, EMNamebuf, EMtitle, EMz)
+        Dim NS As String = NewName_CheckCH(EMmax, EMNamebuf, EMtitle, EMz)
         Dim K As Integer = 列表加入(EMP, EMz, EMnum)
         EMNamebuf(K) = NS
         For M As Integer = 32 To 47 : DataEM(K, M) = If(M < 40, 0, 255) : Next

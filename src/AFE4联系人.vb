@@ -65,7 +65,7 @@ Public Class AFE4联系人
     '新联系人: 组呼, 未用的 ID
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Or E4num >= E4max Then Exit Sub
-        Dim NS As String = 新名称(E4max, E4Namebuf, E4Title, E4z)
+        Dim NS As String = NewName_CheckCH(E4max, E4Namebuf, E4Title, E4z)
         Dim ID As Integer = E4新ID()
         Dim K As Integer = 列表加入(E4P, E4z, E4num)
         E4Namebuf(K) = NS : E4ID(K) = ID : E4TY(K) = 1

@@ -41,7 +41,7 @@ Public Class AFE5接收组
     '新接收组, 第一个联系人为成员 (无成员的组不会载入)
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Or E5num >= E5max Then Exit Sub
-        Dim NS As String = 新名称(E5max, E5Namebuf, E5Title, E5z)
+        Dim NS As String = NewName_CheckCH(E5max, E5Namebuf, E5Title, E5z)
         Dim K As Integer = 列表加入(E5P, E5z, E5num)
         E5Namebuf(K) = NS : E5Mn(K) = 0
         If E4num > 0 Then E5M(K, 0) = 1 : E5Mn(K) = 1

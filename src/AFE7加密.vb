@@ -63,7 +63,7 @@ Public Class AFE7加密
     End Sub
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Or E7num >= E7max Then Exit Sub
-        Dim NS As String = 新名称(E7max, E7Namebuf, E7title, E7Z)
+        Dim NS As String = NewName_CheckCH(E7max, E7Namebuf, E7title, E7Z)
         Dim K As Integer = 列表加入(E7P, E7Z, E7num)
         E7Namebuf(K) = NS : E7KTY(K) = 1 : E7密钥List(K) = StrDup(E7密钥长度(1), "0"c)
         AFE7setup(E7num - 1)

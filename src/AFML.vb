@@ -30,7 +30,7 @@ Public Class AFML
     End Sub
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Or EMLnum >= EMLmax Then Exit Sub
-        Dim NS As String = 新名称(EMLmax, EMLNamebuf, EMLTitle, EMLz)
+        Dim NS As String = NewName_CheckCH(EMLmax, EMLNamebuf, EMLTitle, EMLz)
         EMLNamebuf(列表加入(EMLP, EMLz, EMLnum)) = NS
         AFmessageDGV_init() : 选行(DGV, EMLnum - 1)
         AFML_BNset()

@@ -157,12 +157,6 @@ Module D_ReadE4
         If NS = "" OrElse Alias长度检查失败(NS, L, WorkAliasLength * 2, NS) Then Return False
         Return NSname_Check(列表名称(EP, Namebuf, N), NS, N)
     End Function
-    '新名称: NewName_CheckCH 查看 ZZZ(1..255), 列表的标记数组较短时补齐
-    Public Function 新名称(NameMax As Integer, Namebuf() As String, TS As String, EZ() As Integer) As String
-        Dim Z(255) As Integer
-        Array.Copy(EZ, Z, Math.Min(EZ.Length, 256))
-        Return NewName_CheckCH(NameMax, Namebuf, TS, Z)
-    End Function
     '在列表末尾加入一项, 返回其存储号
     Public Function 列表加入(EP() As Integer, EZ() As Integer, ByRef N As Integer) As Integer
         Dim K As Integer = 1

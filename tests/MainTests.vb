@@ -81,7 +81,7 @@ Public Class MainTests
                CodeplugOpen(Ini & ".none")
                Assert.Contains(".none", M.AF.ToolRunMess.Text)
                System.IO.File.WriteAllText(Ini, "[Run]" & vbLf & "Language = English" & vbLf)
-               TVDebug = False : M.AF.ToolRunMess.Visible = False : LangCheck(1)
+               TVDebug = False : DebugeVisible = False : Langss = "English" : LangCheck(1) : M.AF.ToolRunMess.Visible = False
            End Sub)
     End Sub
 End Class

@@ -17,9 +17,8 @@ Public Class StartTests
     Public Sub TreeNodesOpenPagesAndTabMenuClosesThem()
         UI(Sub()
                Dim F As AF = Begin()
-               Do While F.TC.TabPages.Count > 0
-                   F.ContextForm.Items(0).PerformClick()
-               Loop
+               If F.TC.TabPages.Count > 0 Then F.ContextForm.Items(1).PerformClick() : F.ContextForm.Items(0).PerformClick()
+               Assert.Equal(0, F.TC.TabPages.Count)
                Dim Nodes As New List(Of TreeNode)
                For Each N As TreeNode In F.TreeView1.Nodes(0).Nodes
                    If N.Nodes.Count = 0 Or N.Index = 1 Then Nodes.Add(N)
