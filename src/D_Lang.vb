@@ -428,8 +428,10 @@ Module D_Lang
             .ColumnSlot.HeaderText = LangStr(207)
             .ColumnTxContact.HeaderText = LangStr(230)
             .ColumnRxGroup.HeaderText = LangStr(275)
+            .ColumnScan.HeaderText = LangStr(208)
 
             .BNAdd.Text = LangStr(307)
+            .BNaddn.Text = LangStr(309)
             .BNdel.Text = LangStr(308)
 
 

@@ -90,8 +90,7 @@ Module DCHD数字信道
                 Runng = E5Namebuf(E5P(M - 1)) '接收组
             End If
             .DGV1(8, I).Value = Runng
-            ' The scan list byte indexes E1P directly, with no -1 offset, unlike the contact and
-            ' receive group fields.
+            ' The scan list byte is 1-based like the contact and receive group fields, 0 = none.
             M = CHcheckByte(Z, 58, 0, E1num, "0")
             .DGV1(9, I).Value = If(M > 0, E1Namebuf(E1P(M - 1)), LangStr(1900))
         End With

@@ -63,11 +63,12 @@ Public Class DigitalChannelTests
            End Sub)
     End Sub
 
-    '加满 256 个位置后不能再加; 删到只剩一个后不能再删; 删除后保存打开, 顺序不变
+    '唯一的数字信道不能删; 删除后保存打开, 顺序不变; 加满 256 个位置后不能再加
     <Fact>
-    Public Sub AddSeveralUpTo256AndDeleteDownToOne()
+    Public Sub AddSeveralUpTo256AndDeleteNotTheLast()
         UI(Sub()
                Dim D = Page()
+               Assert.False(D.BNdel.Enabled) : D.BNdel.PerformClick() : Assert.Equal(1, CHDn)
                D.BNAdd.PerformClick() : D.BNAdd.PerformClick()
                D.CB信道编号.SelectedIndex = 1 : D.BNdel.PerformClick()
                Assert.Equal({1, 4}, {CHDI(0), CHDI(1)}) : Assert.Equal("DChannel 3", D.TT信道别名.Text)
@@ -77,11 +78,8 @@ Public Class DigitalChannelTests
                D.BNaddn.PerformClick()
                Assert.Equal(255, CHDn) : Assert.Equal(256, CHDn + CHAn) : Assert.False(D.BNAdd.Enabled)
                D.BNAdd.PerformClick()
-               Assert.Equal(255, CHDn)
-               Do While D.BNdel.Enabled
-                   D.BNdel.PerformClick()
-               Loop
-               Assert.Equal(1, CHDn) : Assert.Equal(3, CH空位())
+               Assert.Equal(255, CHDn) : Assert.Equal(0, CH空位())
+               CodeplugNew()
            End Sub)
     End Sub
 
@@ -103,6 +101,27 @@ Public Class DigitalChannelTests
                Assert.False(D.UPDrxfreq.Visible)
                SaveNewOpen()
                Assert.Equal("Private 1", D.DGV1(7, 0).Value) : Assert.Equal(15, D.CB接收频率.SelectedIndex)
+           End Sub)
+    End Sub
+
+    '新增并改动的信道经替身对讲机写频, 新建后读频, 改动仍在
+    <Fact>
+    Public Sub AddedChannelSurvivesWriteAndRead()
+        RadioStart(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "radio" & Now.Ticks))
+        UI(Sub()
+               Dim D = Page(), M = Global.Valredex.My.MyProject.Forms
+               D.BNAdd.PerformClick() : D.TT信道别名.Text = "Ops" : D.CB色码.SelectedIndex = 7
+               Try
+                   AutoClose() : M.AF写频.Show() : M.AF写频.BNok.PerformClick()
+                   CodeplugNew() : Assert.Equal(1, CHDn)
+                   M.AF读频.Show() : M.AF读频.BNok.PerformClick()
+               Finally
+                   RadioStop()
+               End Try
+               M.AF写频.Hide() : M.AF读频.Hide()
+               Assert.Equal(2, CHDn) : D.CB信道编号.SelectedIndex = 1
+               Assert.Equal("Ops", D.TT信道别名.Text) : Assert.Equal(7, D.CB色码.SelectedIndex)
+               CodeplugNew()
            End Sub)
     End Sub
 End Class
