@@ -52,9 +52,8 @@ Module Csetting
                                 LangCode = 0
                                 Langss = "Chinese"
                             Case "korean"
-                                ' Korean leaves Langss unchanged, so the menus and the saved
-                                ' Language line follow whatever Langss held before.
                                 LangCode = 2
+                                Langss = "Korean"
                             Case "english"
                                 LangCode = 1
                                 Langss = "English"

@@ -1,5 +1,5 @@
 Public Class MainTests
-    '语言: 菜单选英文再选中文, 菜单、树、已开页面与对话框随之改变, 选择存入 Setting.ini
+    '语言: 菜单选英文再选中文, 菜单、树、已开页面与对话框随之改变; 选择存入 Setting.ini, 再次启动时仍用
     <Fact>
     Public Sub LanguageMenuChangesTextsAndIsKept()
         UI(Sub()
@@ -14,10 +14,11 @@ Public Class MainTests
                Assert.Equal(LS(0, 1), M.AF.FileMenu.Text)
                Assert.Equal(LS(0, 11), M.AF.TreeView1.Nodes(0).Nodes(0).Text)
                Assert.Equal(LS(0, 23), M.AF.TC.SelectedTab.Text)
-               Assert.Contains("Language = Chinese", System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
+               M.AF.L韩文.PerformClick()
+               Assert.Contains("Language = Korean", System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
                LangCode = 1 : SettingINI()
-               Assert.Equal(0, LangCode)
-               Assert.True(M.AF.LChinese.Checked)
+               Assert.Equal(2, LangCode)
+               Assert.True(M.AF.L韩文.Checked And M.AF.LEnglish.Available)
                M.AF.LEnglish.PerformClick()
            End Sub)
     End Sub

@@ -3,7 +3,6 @@
 ''' </summary>
 Public Class SettingsTests
     Implements IDisposable
-    Private ReadOnly Fs As Global.Valredex.My.MyProject.MyForms = Global.Valredex.My.MyProject.Forms
     Private Sub SaveNewOpen()
         Dim F As String = System.IO.Path.GetTempFileName()
         Assert.True(CodeplugSave(F))
@@ -11,7 +10,7 @@ Public Class SettingsTests
         Assert.True(CodeplugOpen(F))
     End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
-        CodeplugNew()
+        UI(Sub() CodeplugNew())
     End Sub
     Private Sub Person(Form As Object, Handler As String, ParamArray A() As Object)
         Form.GetType().GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, A)
@@ -19,57 +18,72 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub BasicInfoSerialNumberKept()
-        Begin().PageOpen(Fs.AF1, 11)
-        Fs.AF1.TT序列号.Text = "SN-42"
-        SaveNewOpen()
-        Assert.Equal("SN-42", Fs.AF1.TT序列号.Text)
+        UI(Sub()
+               Dim Fs = Global.Valredex.My.MyProject.Forms
+               Begin().PageOpen(Fs.AF1, 11)
+               Fs.AF1.TT序列号.Text = "SN-42"
+               SaveNewOpen()
+               Assert.Equal("SN-42", Fs.AF1.TT序列号.Text)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub GeneralSettingsKept()
-        Begin().PageOpen(Fs.AF2A, 12)
-        Fs.AF2A.UP最大音量.Value = 12
-        Fs.AF2A.CK单独工作.Checked = True
-        Fs.AF2A.CK读写频密码.Checked = True
-        Fs.AF2A.TT读写频密码.Text = "1234" : Fs.AF2A.TT确认密码.Text = "1234"
-        Person(Fs.AF2A, "TT密码_KeyDown", Fs.AF2A.TT确认密码, New KeyEventArgs(Keys.Enter))
-        SaveNewOpen()
-        Assert.Equal(12D, Fs.AF2A.UP最大音量.Value)
-        Assert.True(Fs.AF2A.CK单独工作.Checked)
-        Assert.True(Fs.AF2A.CK读写频密码.Checked)
-        Assert.Equal("1234", Data_Chr(WW02, P2RWPwd, P2RWPwd + 7))
+        UI(Sub()
+               Dim Fs = Global.Valredex.My.MyProject.Forms
+               Begin().PageOpen(Fs.AF2A, 12)
+               Fs.AF2A.UP最大音量.Value = 12
+               Fs.AF2A.CK单独工作.Checked = True
+               Fs.AF2A.CK读写频密码.Checked = True
+               Fs.AF2A.TT读写频密码.Text = "1234" : Fs.AF2A.TT确认密码.Text = "1234"
+               Person(Fs.AF2A, "TT密码_KeyDown", Fs.AF2A.TT确认密码, New KeyEventArgs(Keys.Enter))
+               SaveNewOpen()
+               Assert.Equal(12D, Fs.AF2A.UP最大音量.Value)
+               Assert.True(Fs.AF2A.CK单独工作.Checked)
+               Assert.True(Fs.AF2A.CK读写频密码.Checked)
+               Assert.Equal("1234", Data_Chr(WW02, P2RWPwd, P2RWPwd + 7))
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub KeysKept()
-        Begin().PageOpen(Fs.AF3, 28)
-        Fs.AF3.CBTKS.SelectedIndex = 7
-        Person(Fs.AF3, "DGV_CellClick", Fs.AF3.DGV, New DataGridViewCellEventArgs(1, 2))
-        Fs.AF3.LT模式.SelectedIndex = 1
-        SaveNewOpen()
-        Assert.Equal(SC.BTKS(7), WW02(JP2TKS))
-        Assert.Equal(7, Fs.AF3.CBTKS.SelectedIndex)
-        Assert.Equal(LangStr(165), Fs.AF3.DGV.Rows(2).Cells(1).Value)
+        UI(Sub()
+               Dim Fs = Global.Valredex.My.MyProject.Forms
+               Begin().PageOpen(Fs.AF3, 28)
+               Fs.AF3.CBTKS.SelectedIndex = 7
+               Person(Fs.AF3, "DGV_CellClick", Fs.AF3.DGV, New DataGridViewCellEventArgs(1, 2))
+               Fs.AF3.LT模式.SelectedIndex = 1
+               SaveNewOpen()
+               Assert.Equal(SC.BTKS(7), WW02(JP2TKS))
+               Assert.Equal(7, Fs.AF3.CBTKS.SelectedIndex)
+               Assert.Equal(LangStr(165), Fs.AF3.DGV.Rows(2).Cells(1).Value)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub PromptTonesAllOffKept()
-        Begin().PageOpen(Fs.AF4, 32)
-        Fs.AF4.CK关闭所有提示音.Checked = True
-        SaveNewOpen()
-        Assert.True(Fs.AF4.CK关闭所有提示音.Checked)
-        Assert.False(Fs.AF4.CK遥毙.Checked)
-        Assert.Equal(0, WW0A(PA开机))
+        UI(Sub()
+               Dim Fs = Global.Valredex.My.MyProject.Forms
+               Begin().PageOpen(Fs.AF4, 32)
+               Fs.AF4.CK关闭所有提示音.Checked = True
+               SaveNewOpen()
+               Assert.True(Fs.AF4.CK关闭所有提示音.Checked)
+               Assert.False(Fs.AF4.CK遥毙.Checked)
+               Assert.Equal(0, WW0A(PA开机))
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub DmrBasicsKept()
-        Begin().PageOpen(Fs.AFA, 45)
-        Fs.AFA.UP本机ID数字.Value = 1234567
-        Fs.AFA.CK遥毙解码.Checked = True
-        SaveNewOpen()
-        Assert.Equal(1234567D, Fs.AFA.UP本机ID数字.Value)
-        Assert.True(Fs.AFA.CK遥毙解码.Checked)
-        Assert.Equal(1, WW03(P3DecodeCfg2) And 1)
+        UI(Sub()
+               Dim Fs = Global.Valredex.My.MyProject.Forms
+               Begin().PageOpen(Fs.AFA, 45)
+               Fs.AFA.UP本机ID数字.Value = 1234567
+               Fs.AFA.CK遥毙解码.Checked = True
+               SaveNewOpen()
+               Assert.Equal(1234567D, Fs.AFA.UP本机ID数字.Value)
+               Assert.True(Fs.AFA.CK遥毙解码.Checked)
+               Assert.Equal(1, WW03(P3DecodeCfg2) And 1)
+           End Sub)
     End Sub
 End Class
