@@ -133,10 +133,10 @@ Public Class AF
         AFAbout.ShowDialog()
     End Sub
     Private Sub LChinese_Click(sender As Object, e As EventArgs) Handles LChinese.Click, Toolchinese.Click
-        Langss = "Chinese" : LLang刷新(0, True, 1)
+        Langss = "Chinese" : LLang刷新(0, True, 1) : TC.Refresh()
     End Sub
     Private Sub LEnglish_Click(sender As Object, e As EventArgs) Handles LEnglish.Click, ToolEnglish.Click
-        Langss = "English" : LLang刷新(1, True, 1)
+        Langss = "English" : LLang刷新(1, True, 1) : TC.Refresh()
     End Sub
     Private Sub AF_Load(sender As Object, e As EventArgs) Handles Me.Load
         ProgVerDF = "V1.0" : ProgVer = ProgVerDF : ProgDateDF = "2026/12/15" : ProgDate = ProgDateDF
@@ -169,6 +169,6 @@ Public Class AF
         If 时钟同步() Then MsgBox.FormMsgBox(LangStr(500), 213, LangStr(430) & " OK")
     End Sub
     Private Sub L韩文_Click(sender As Object, e As EventArgs) Handles L韩文.Click
-        Langss = "Korean" : LLang刷新(2, True, 1)
+        Langss = "Korean" : LLang刷新(2, True, 1) : TC.Refresh()
     End Sub
 End Class
