@@ -37,11 +37,7 @@ Public Class AF5
     Private Sub DGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Forminit Or e.RowIndex < 0 Then Exit Sub
         Dim K As Integer = EMP(e.RowIndex)
-        Dim NS As String = Trim(DGV(0, e.RowIndex).Value & "")
-        Forminit = True
-        If 名称可用(NS, EMP, EMNamebuf, EMnum) Then EMNamebuf(K) = NS
-        DGV(0, e.RowIndex).Value = EMNamebuf(K)
-        Forminit = False
+        EMNamebuf(K) = 列表改名(DGV, e.RowIndex, EMNamebuf(K), EMNamebuf, EMP, EMnum)
     End Sub
     Private Sub CB报警类型_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB报警类型.SelectedIndexChanged
         If Forminit Or EMDGV < 0 Then Exit Sub

@@ -28,15 +28,9 @@ Public Class AFE5接收组
     End Sub
     Private Sub DGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Forminit Or e.RowIndex < 0 Then Exit Sub
-        Dim K As Integer = E5P(e.RowIndex)
-        Dim NS As String = Trim(DGV(0, e.RowIndex).Value & "")
-        Forminit = True
-        If 名称可用(NS, E5P, E5Namebuf, E5num) Then
-            DGVnamechange(AF6数字信道1.DGV1, 8, E5Namebuf(K), NS)
-            E5Namebuf(K) = NS
-        End If
-        DGV(0, e.RowIndex).Value = E5Namebuf(K)
-        Forminit = False
+        Dim K As Integer = E5P(e.RowIndex), OLD As String = E5Namebuf(K)
+        E5Namebuf(K) = 列表改名(DGV, e.RowIndex, OLD, E5Namebuf, E5P, E5num)
+        DGVnamechange(AF6数字信道1.DGV1, 8, OLD, E5Namebuf(K))
     End Sub
     '新接收组, 第一个联系人为成员 (无成员的组不会载入)
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click

@@ -85,18 +85,16 @@ Module Dfunc
     ''' 列表刷新: NoneS 不为空时作为第0项, 其后为 Namebuf(EP(0..N-1))
     ''' </summary>
     Public Function ComboBox刷新1(CB As ComboBox, NoneS As String, EP() As Integer, Namebuf() As String, N As Integer) As Boolean
-        CB.Items.Clear()
-        If NoneS <> "" Then CB.Items.Add(NoneS)
-        For I As Integer = 0 To N - 1
-            CB.Items.Add(Namebuf(EP(I)))
-        Next
-        Return True
+        Return 名称项刷新(CB.Items, NoneS, EP, Namebuf, N)
     End Function
     Public Function ListBox刷新1(LT As ListBox, NoneS As String, EP() As Integer, Namebuf() As String, N As Integer) As Boolean
-        LT.Items.Clear()
-        If NoneS <> "" Then LT.Items.Add(NoneS)
+        Return 名称项刷新(LT.Items, NoneS, EP, Namebuf, N)
+    End Function
+    Function 名称项刷新(Items As IList, NoneS As String, EP() As Integer, Namebuf() As String, N As Integer) As Boolean
+        Items.Clear()
+        If NoneS <> "" Then Items.Add(NoneS)
         For I As Integer = 0 To N - 1
-            LT.Items.Add(Namebuf(EP(I)))
+            Items.Add(Namebuf(EP(I)))
         Next
         Return True
     End Function
