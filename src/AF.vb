@@ -150,7 +150,6 @@ Public Class AF
         Com端口初始化("")
         If ComportINI <> "" Then Comname_set(ComportINI)
         Lang全部刷新()
-        AFcom_Lang()
         If LogonLoad Then CodeplugNew()
         ModelList(0) = Modelname
         ModelMenu_set()

@@ -115,17 +115,14 @@ Public Class AFCA
     Sub A位存(P As Integer, M As Integer, BL As Boolean)
         A值存(P, M, IIf(BL, M, 0))
     End Sub
-    '频率回存: J = 36 接收, 40 发射
-    Sub A频率存(J As Integer, F As Double)
-        FreqToCH(CH, Z, J, F)
+    '频率回存: 本页收发同频 (AF6CHAsetup 以接收频率写发射频率), 字节 36 与 40 同写; 频率表中没有的频率不取, 页面显示所存频率
+    Sub A频率存(F As Double)
+        If EUfreqFind(F) = -1 Then F = CHFreqMHz(Z, 36)
+        FreqToCH(CH, Z, 36, F) : FreqToCH(CH, Z, 40, F)
         Forminit = True
-        If J = 36 Then
-            UP接收频率.Value = F : CB接收频率.SelectedIndex = EUfreqFind(F) : DGV(2, DGV2RI).Value = F
-        Else
-            UP发射频率.Value = F : CB发射频率.SelectedIndex = EUfreqFind(F) : DGV(3, DGV2RI).Value = F
-        End If
+        UP接收频率.Value = F : UP发射频率.Value = F : UPDrxfreq.Value = F : UPDTxfreq.Value = F
+        CB接收频率.SelectedIndex = EUfreqFind(F) : CB发射频率.SelectedIndex = EUfreqFind(F) : DGV(2, DGV2RI).Value = F : DGV(3, DGV2RI).Value = F
         Forminit = False
-        If J = 36 And CK频率同步.Checked Then A频率存(40, F)
     End Sub
     '别名回存: 长度, 重名, 表格与 CHname
     Sub A别名存(TT As TextBox)
@@ -188,30 +185,25 @@ Public Class AFCA
     Private Sub CB接收频率_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB接收频率.SelectedIndexChanged
         If CB接收频率.SelectedIndex < 0 Then Exit Sub
         If Forminit Then UP接收频率.Value = EUFREQ(CB接收频率.SelectedIndex) : Exit Sub
-        A频率存(36, EUFREQ(CB接收频率.SelectedIndex))
+        A频率存(EUFREQ(CB接收频率.SelectedIndex))
     End Sub
     Private Sub CB发射频率_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB发射频率.SelectedIndexChanged
         If CB发射频率.SelectedIndex < 0 Then Exit Sub
         If Forminit Then UP发射频率.Value = EUFREQ(CB发射频率.SelectedIndex) : Exit Sub
-        A频率存(40, EUFREQ(CB发射频率.SelectedIndex))
+        A频率存(EUFREQ(CB发射频率.SelectedIndex))
     End Sub
-    Private Sub UP接收频率_ValueChanged(sender As Object, e As EventArgs) Handles UP接收频率.ValueChanged, UPDrxfreq.ValueChanged
+    Private Sub UP频率_ValueChanged(sender As Object, e As EventArgs) Handles UP接收频率.ValueChanged, UPDrxfreq.ValueChanged, UP发射频率.ValueChanged, UPDTxfreq.ValueChanged
         If Forminit Then Exit Sub
-        A频率存(36, sender.Value)
-    End Sub
-    Private Sub UP发射频率_ValueChanged(sender As Object, e As EventArgs) Handles UP发射频率.ValueChanged, UPDTxfreq.ValueChanged
-        If Forminit Then Exit Sub
-        A频率存(40, sender.Value)
+        A频率存(sender.Value)
     End Sub
     Private Sub BNcopyR_Click(sender As Object, e As EventArgs) Handles BNcopyR.Click
-        A频率存(40, CHFreqMHz(Z, 36))
+        A频率存(CHFreqMHz(Z, 36))
     End Sub
     Private Sub BNcopyT_Click(sender As Object, e As EventArgs) Handles BNcopyT.Click
-        A频率存(36, CHFreqMHz(Z, 40))
+        A频率存(CHFreqMHz(Z, 40))
     End Sub
     Private Sub CK频率同步_CheckedChanged(sender As Object, e As EventArgs) Handles CK频率同步.CheckedChanged
         If Forminit Then Exit Sub
-        If CK频率同步.Checked Then A频率存(40, CHFreqMHz(Z, 36))
         RXONLY_SET(Not CK只接收.Checked)
     End Sub
     Private Sub CB信道间隔_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB信道间隔.SelectedIndexChanged

@@ -5,7 +5,9 @@ Module Codeplug
     Function WWs() As Byte()()
         Return {WW01, WW02, WW03, WW04, WW05, WW06, WW07, WW08, WW0A, WWKL, WWML}
     End Function
+    '备份 WW (先打包页面上未保存的改动), 打开或读频失败时以此恢复
     Public Function WWbackup() As Object
+        DataToWrite()
         Dim B As New List(Of Byte())
         For Each D As Byte() In WWs()
             B.Add(D.Clone())

@@ -105,6 +105,7 @@ End Select
         AFML_Lang()
         Lang_AFmsg()
         Lang_ISP()
+        AFcom_Lang()
     End Sub
 
 

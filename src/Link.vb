@@ -143,7 +143,7 @@ Module Link
             Array.Copy(RRs(I), 0, WWs(I), 1, Math.Min(RRs(I).Length, WWs(I).Length - 1))
         Next
         If Not CodeplugDecode(Old) Then Return False
-        Modelname = DDtoUniName(WW01, 160, 16)
+        Modelname = DDtoUniName(WW01, 160, 16) : AF.TreeView1.Nodes(0).Text = Modelname
         ALL_LoadformOP()
         Return True
     End Function
@@ -168,6 +168,7 @@ Module Link
         ComCloseD(TVDebug)
         If Not BN连接断开Click(AF写频.BNok, Twait, LangStr(142)) Then Return False
         If IDadd Then IDtoWW(WW03, P3本机ID数字, IDSSS(WW03, P3本机ID数字) + 1)
+        Read后界面更新()
         Return True
     End Function
     '时钟同步

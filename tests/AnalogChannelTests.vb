@@ -57,6 +57,29 @@ Public Class AnalogChannelTests
            End Sub)
     End Sub
 
+    '本页收发同频: 选发射或接收频率, 两列与两个微调同为所选频率; 频率表外的频率不取
+    <Fact>
+    Public Sub FrequencyChosenIsBothAndOutsideTableRefused()
+        UI(Sub()
+               CodeplugNew()
+               Begin().PageOpen(A(), 18)
+               With A()
+                   .BNadd.PerformClick()
+                   .CB信道编号.SelectedIndex = 0
+                   .CB发射频率.SelectedIndex = 6
+                   .CB信道编号.SelectedIndex = 1
+                   .UP接收频率.Value = 446.05625D
+                   .UP接收频率.Value = 520.5D
+                   Assert.Equal({446.05625D, 446.05625D, 4}, { .UP接收频率.Value, .UP发射频率.Value, .CB接收频率.SelectedIndex})
+                   Dim F As String = System.IO.Path.GetTempFileName()
+                   Assert.True(CodeplugSave(F)) : CodeplugNew() : Assert.True(CodeplugOpen(F))
+                   Assert.Equal({446.08125, 446.08125, 446.05625, 446.05625}, {CHFreqMHz(CHAI(0), 36), CHFreqMHz(CHAI(0), 40), CHFreqMHz(CHAI(1), 36), CHFreqMHz(CHAI(1), 40)})
+                   Assert.Equal({446.08125, 446.08125, 446.05625, 446.05625}, { .DGV(2, 0).Value, .DGV(3, 0).Value, .DGV(2, 1).Value, .DGV(3, 1).Value})
+               End With
+               CodeplugNew()
+           End Sub)
+    End Sub
+
     '表格内的编辑控件: 单击单元格打开, 选定后回存并隐藏
     <Fact>
     Public Sub GridEditorsStoreAndHide()

@@ -11,6 +11,12 @@ Public Class DigitalChannelTests
         Dim F As String = System.IO.Path.GetTempFileName()
         Assert.True(CodeplugSave(F)) : CodeplugNew() : Assert.Equal(1, CHDn) : Assert.True(CodeplugOpen(F))
     End Sub
+    '如人输入别名: 全选, 逐键输入, 按 Enter
+    Sub Type(D As AF6数字信道1, S As String)
+        D.TT信道别名.SelectAll()
+        For Each C As Char In S : D.TT信道别名.SelectedText = C : Next
+        GetType(AF6数字信道1).GetMethod("TT信道别名_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(D, {D.TT信道别名, New KeyEventArgs(Keys.Enter)})
+    End Sub
 
     '页面显示默认数据; 表格内编辑控件隐藏; 第一个空位是 3 (1 数字, 2 模拟)
     <Fact>
@@ -34,9 +40,9 @@ Public Class DigitalChannelTests
                Dim D = Page()
                D.BNAdd.PerformClick()
                Assert.Equal(2, CHDn) : Assert.Equal(3, CHDI(1)) : Assert.Equal("DChannel 2", D.TT信道别名.Text)
-               D.TT信道别名.Text = "DChannel 1" '重名不取
-               Assert.Equal("DChannel 2", CHname(3))
-               D.TT信道别名.Text = "Ops"
+               Type(D, "DChannel 1") '重名不取, 文本框显示所存别名
+               Assert.Equal({"DChannel 2", "DChannel 2", "DChannel 2"}, {CHname(3), D.DGV1(1, 1).Value, D.TT信道别名.Text})
+               Type(D, "Ops")
                D.CB接收频率.SelectedIndex = 3 : D.CB色码.SelectedIndex = 7 : D.CB时隙.SelectedIndex = 1 : D.CK个呼确认.Checked = True
                D.CB发射允许条件.SelectedIndex = 2 : D.CK只接收.Checked = True
                D.CB超时禁发时间.SelectedIndex = 5 : D.UP预告警时间.Value = 4 : D.UP再按键时间.Value = 30
@@ -60,6 +66,22 @@ Public Class DigitalChannelTests
                Assert.Equal(7, CH(3, 44))
                D.CB信道编号.SelectedIndex = 0
                Assert.Equal("DChannel 1", D.TT信道别名.Text) : Assert.False(D.CK只接收.Checked)
+           End Sub)
+    End Sub
+
+    '逐键输入的长别名取前 16 个字符; 频率同步选中时偏移与复制按钮不可用, 取消后可用
+    <Fact>
+    Public Sub LongAliasCutAndFrequencySync()
+        UI(Sub()
+               Dim D = Page()
+               Type(D, "ABCDEFGHIJKLMNOPQRSTUV")
+               Assert.Equal({"ABCDEFGHIJKLMNOP", "ABCDEFGHIJKLMNOP"}, {D.TT信道别名.Text, D.DGV1(1, 0).Value})
+               D.CK频率同步.Checked = True
+               Assert.False(D.BNcopyR.Enabled Or D.BNcopyT.Enabled Or D.LB偏移.Enabled)
+               D.CK频率同步.Checked = False
+               Assert.True(D.BNcopyR.Enabled And D.BNcopyT.Enabled And D.LB偏移.Enabled)
+               SaveNewOpen()
+               Assert.Equal("ABCDEFGHIJKLMNOP", D.TT信道别名.Text)
            End Sub)
     End Sub
 
@@ -110,7 +132,7 @@ Public Class DigitalChannelTests
         RadioStart(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "radio" & Now.Ticks))
         UI(Sub()
                Dim D = Page(), M = Global.Valredex.My.MyProject.Forms
-               D.BNAdd.PerformClick() : D.TT信道别名.Text = "Ops" : D.CB色码.SelectedIndex = 7
+               D.BNAdd.PerformClick() : Type(D, "Ops") : D.CB色码.SelectedIndex = 7
                Try
                    AutoClose() : M.AF写频.Show() : M.AF写频.BNok.PerformClick()
                    CodeplugNew() : Assert.Equal(1, CHDn)

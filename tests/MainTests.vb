@@ -14,6 +14,7 @@ Public Class MainTests
                Assert.Equal(LS(0, 1), M.AF.FileMenu.Text)
                Assert.Equal(LS(0, 11), M.AF.TreeView1.Nodes(0).Nodes(0).Text)
                Assert.Equal(LS(0, 23), M.AF.TC.SelectedTab.Text)
+               Assert.Equal(LS(0, 512), M.AFcom.BNok.Text)
                M.AF.L韩文.PerformClick()
                Assert.Contains("Language = Korean", System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
                LangCode = 1 : SettingINI()
@@ -41,7 +42,7 @@ Public Class MainTests
            End Sub)
     End Sub
 
-    '文件: 新建, 改信道名, 保存, 再新建, 打开后显示改过的名称; 有坏行的文件被拒绝并提示, 数据不变
+    '文件: 新建, 改信道名, 保存, 再新建, 打开后显示改过的名称; 有坏行或不能解码 (联系人 ID 为 0) 的文件被拒绝并提示, 未保存的改动仍在
     <Fact>
     Public Sub SaveAndOpenKeepAChange()
         UI(Sub()
@@ -55,13 +56,21 @@ Public Class MainTests
                Assert.Equal("Saved name", CHname(CHDI(0)))
                Assert.Equal("Saved name", Global.Valredex.My.MyProject.Forms.AF6数字信道1.DGV1(1, 0).Value)
                Dim L As New List(Of String)(System.IO.File.ReadAllLines(F))
-               L.Insert(3, "08CH02 12 3X")
-               System.IO.File.WriteAllLines(F, L)
+               Dim I As Integer = L.FindIndex(Function(S) S.StartsWith("04E401"))
+               Dim B() As String = L(I).Split(" "c)
+               For J As Integer = 33 To 36 : B(J) = "00" : Next
+               L(I) = String.Join(" ", B) : System.IO.File.WriteAllLines(F, L)
                CodeplugNew()
+               CHname(CHDI(0)) = "Delta"
                AutoClose()
                Assert.False(CodeplugOpen(F))
-               Assert.Single(Messages)
-               Assert.Equal("DChannel 1", CHname(CHDI(0)))
+               L.Insert(3, "08CH02 12 3X") : System.IO.File.WriteAllLines(F, L)
+               Assert.False(CodeplugOpen(F))
+               Assert.Equal(2, Messages.Count)
+               Assert.Equal("Delta", CHname(CHDI(0)))
+               Assert.True(CodeplugSave(F)) : CodeplugNew() : Assert.True(CodeplugOpen(F))
+               Assert.Equal("Delta", CHname(CHDI(0)))
+               CodeplugNew()
            End Sub)
     End Sub
 

@@ -1,20 +1,27 @@
 Public Class RadioTests
-    '写频后改信道名, 读频读回写入的名称; 读写频密码错误时不读; 替身停止时读频失败而不挂起
+    '空替身读频失败, 未保存的改动仍在; 写频 (ID +1, 打开的页面随之更新) 后改信道名, 读频读回写入的名称与机型名;
+    '读写频密码错误时不读; 替身停止时读频失败而不挂起
     <Fact>
     Public Sub WriteThenReadBringsNameBack()
         RadioStart(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "radio" & Now.Ticks))
         UI(Sub()
                Dim M = Global.Valredex.My.MyProject.Forms
                Try
-                   M.AF写频.Show() : M.AF读频.Show()
+                   M.AF写频.Show() : M.AF读频.Show() : Begin().PageOpen(M.AFA, 45)
+                   CHname(CHDI(0)) = "Delta"
+                   AutoClose()
+                   M.AF读频.BNok.PerformClick()
+                   Assert.Equal({LangStr(93) & " NG"}, Messages.ToArray())
+                   Assert.Equal("Delta", CHname(CHDI(0)))
+                   Modelname = "VR-9"
                    AutoClose()
                    M.AF写频.CKID自动增1.Checked = True
                    M.AF写频.BNok.PerformClick()
                    Assert.Equal({LangStr(142) & " OK"}, Messages.ToArray())
-                   Assert.Equal(2, IDSSS(WW03, P3本机ID数字))
-                   CHname(CHDI(0)) = "Changed"
+                   Assert.Equal(2, IDSSS(WW03, P3本机ID数字)) : Assert.Equal(2D, M.AFA.UP本机ID数字.Value)
+                   CodeplugNew()
                    M.AF读频.BNok.PerformClick()
-                   Assert.Equal("DChannel 1", CHname(CHDI(0)))
+                   Assert.Equal("Delta", CHname(CHDI(0))) : Assert.Equal("VR-9", M.AF.TreeView1.Nodes(0).Text)
                    Assert.Equal(1, IDSSS(WW03, P3本机ID数字))
 
                    WW02(P2PwdEn) = 1 : STRtoD(WW02, P2RWPwd, "1234", 8, 255)
