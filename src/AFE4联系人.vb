@@ -78,6 +78,7 @@ Public Class AFE4联系人
         列表移除(E4P, E4z, E4num, R)
         CHDvalueset(48, 2, R + 1, 0, 0, "")
         移除成员1(R + 1)
+        KL移除(1, R + 1)
         E5空组删除()
         AFE4setup(True, R)
     End Sub

@@ -39,6 +39,7 @@ Public Class AFML
         If Forminit Or EMLDGV < 0 Or EMLnum < 2 Then Exit Sub
         Dim R As Integer = EMLDGV
         列表移除(EMLP, EMLz, EMLnum, R)
+        KL移除(3, R + 1)
         AFmessageDGV_init() : 选行(DGV, Math.Min(R, EMLnum - 1))
         AFML_BNset()
     End Sub

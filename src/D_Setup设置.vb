@@ -65,6 +65,14 @@ Module D_Setup设置
         Lang_AF3按键()
     End Sub
     ''' <summary>
+    ''' 一键通表删除联系人 (O = 1) 或短信 (O = 3) 后: 指向被删者的键改为无 (0), 指向其后的减一
+    ''' </summary>
+    Public Sub KL移除(O As Integer, DelSN As Integer)
+        For P As Integer = 16 + O To 39 Step 4
+            If WWKL(P) = DelSN Then WWKL(P) = 0 Else If WWKL(P) > DelSN Then WWKL(P) -= 1
+        Next
+    End Sub
+    ''' <summary>
     ''' 提示音: WW0A 的 PA 字节 (0/1), 固定提示音音量等级, 通话允许提示音 (WW0A 17)
     ''' </summary>
     Public Sub AF4setup()

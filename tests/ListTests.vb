@@ -28,8 +28,10 @@ Public Class ListTests
                Assert.Equal(1, E4TY(E4P(0)))
                Dim Z As Integer = CHDI(0)
                IntToDD(CH, Z, 48, 4) : E5M(E5P(0), 1) = 3 : E5Mn(E5P(0)) = 2
+               WWKL(17) = 3 : WWKL(21) = 2                '一键通: 键 1 呼 All Call, 键 2 呼 Private 1
                选行(F.DGV, 1) : F.BNdel.PerformClick()    '删除 Private 1
                Assert.Equal(3, DDint(CH, Z, 48)) : Assert.Equal(2, E5M(E5P(0), 1))
+               Assert.Equal(2, WWKL(17)) : Assert.Equal(0, WWKL(21))
                SaveNewOpen()
                Assert.Equal(3, E4num)
                Assert.Equal("Boss", E4Namebuf(E4P(DDint(CH, CHDI(0), 48) - 1)))
@@ -133,8 +135,10 @@ Public Class ListTests
                F.BNAdd.PerformClick()
                Assert.Equal(2, EMLnum) : Assert.Equal("HELLO1", F.TT短信.Text)
                F.TT短信.Text = "Meet at 5"
+               WWKL(19) = 2 : WWKL(23) = 1                '一键通: 键 1 发第二条, 键 2 发第一条
                选行(F.DGV, 0) : F.BNdel.PerformClick()
                Assert.Equal("Meet at 5", F.DGV(1, 0).Value)
+               Assert.Equal(1, WWKL(19)) : Assert.Equal(0, WWKL(23))
                SaveNewOpen()
                Assert.Equal(1, EMLnum) : Assert.Equal("Meet at 5", EMLNamebuf(EMLP(0)))
                CodeplugNew()
