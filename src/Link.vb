@@ -5,6 +5,7 @@
 ''' 时钟: 43 | 14 个 ASCII 数字 yyyyMMddHHmmss           回复 43 00
 ''' 断开: 00 26 00 23 02 00 51 11 01 00 00 FF FF         回复 同样 13 字节 + 状态 00
 ''' 区: 01 02 03 04 05 06 07 08 0A FF 32, 4B (KL 一键通), 4D (ML 短信); 每帧最多 512 字节数据.
+''' 固件升级: 文件的字节依次写到区 80, 81, ... (每区 64 KB, 地址 = 区内序号), 然后断开.
 ''' 读到的区字节 a 存于 RRxx(a - 1) (基址 15 的检查与转数组即按此).
 ''' </summary>
 Module Link
@@ -108,9 +109,9 @@ Module Link
         PB.Maximum = Max : PB.Value = 0
         Return True
     End Function
-    Function LinkFail() As Boolean
+    Function LinkFail(Optional Name As String = Nothing) As Boolean
         ComCloseD(TVDebug)
-        MsgBox.FormMsgBox(LangStr(500), 213, LangStr(141) & "/" & LangStr(142) & " NG")
+        MsgBox.FormMsgBox(LangStr(500), 213, If(Name, LangStr(141) & "/" & LangStr(142)) & " NG")
         Return False
     End Function
 
@@ -170,6 +171,25 @@ Module Link
         If IDadd Then IDtoWW(WW03, P3本机ID数字, IDSSS(WW03, P3本机ID数字) + 1)
         Read后界面更新()
         Return True
+    End Function
+    ''' <summary>
+    ''' 固件升级: 路径记为 UpDataLoad, 文件送到对讲机
+    ''' </summary>
+    Public Function 固件升级(Path As String) As Boolean
+        If Path = "" OrElse Not IO.File.Exists(Path) Then
+            MsgBox.FormMsgBox(LangStr(500), 213, LangStr(49) & " " & Path & " " & LangStr(529))
+            Return False
+        End If
+        UpDataLoad = Path : SettingINI_save()
+        Dim D() As Byte = IO.File.ReadAllBytes(Path)
+        If Not LinkOpen(AFISP.ProgressBar1, D.Length) Then Return False
+        Dim Sum As Integer = 0
+        For K As Integer = 0 To (D.Length - 1) \ 65536
+            Dim Part() As Byte = D.Skip(K * 65536).Take(65536).ToArray()
+            If Not AreaWrite(&H80 + K, Part, 0, Part.Length - 1, AFISP.ProgressBar1, Sum) Then Return LinkFail(LangStr(134))
+        Next
+        ComCloseD(TVDebug)
+        Return BN连接断开Click(AFISP.BN升级, Twait, LangStr(134))
     End Function
     '时钟同步
     Public Function 时钟同步() As Boolean

@@ -43,4 +43,28 @@ Public Class RadioTests
                CodeplugNew()
            End Sub)
     End Sub
+
+    '固件升级: 空路径不送; 文件 (超过一区 64 KB) 经替身完整送达, 路径记为 UpDataLoad
+    <Fact>
+    Public Sub UpgradeSendsFileWhole()
+        Dim Memory As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "radio" & Now.Ticks)
+        RadioStart(Memory)
+        UI(Sub()
+               Dim M = Global.Valredex.My.MyProject.Forms
+               Try
+                   M.AFISP.Show() : M.AFISP.TextBox1.Text = ""
+                   AutoClose() : M.AFISP.BN升级.PerformClick()
+                   Assert.Single(Messages) : Assert.Empty(System.IO.Directory.GetFiles(Memory))
+                   Dim F As String = System.IO.Path.GetTempFileName(), D(69999) As Byte, R As New Random(1)
+                   R.NextBytes(D) : System.IO.File.WriteAllBytes(F, D)
+                   M.AFISP.TextBox1.Text = F
+                   AutoClose() : M.AFISP.BN升级.PerformClick()
+                   Assert.Equal({LangStr(134) & " OK"}, Messages.ToArray())
+                   Assert.Equal(D, System.IO.File.ReadAllBytes(Memory & "/80").Concat(System.IO.File.ReadAllBytes(Memory & "/81")))
+                   Assert.Equal(F, UpDataLoad)
+               Finally
+                   RadioStop() : M.AFISP.Hide()
+               End Try
+           End Sub)
+    End Sub
 End Class

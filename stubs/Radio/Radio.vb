@@ -1,5 +1,6 @@
 ' Stand-in for the two-way radio: answers the programming frames on standard input/output, so that what is written reads back.
 ' Frame (both ways): 5F 5F | body length (2 bytes, low first) | body | 55. Memory: one file per area in the folder given.
+' Firmware sent by an upgrade is kept like an area: areas 80 and up, 64 KB each, in files 80, 81, ...
 Imports System.IO
 Imports System.Linq
 
@@ -84,7 +85,7 @@ Module Radio
                 File.WriteAllText(Path.Combine(Folder, "clock"), digits)
                 Return New Byte() {&H43, &H0}
             Case &H52, &H57
-                If body.Length < 6 OrElse Array.IndexOf(Areas, body(1)) < 0 Then Return Nothing
+                If body.Length < 6 OrElse (Array.IndexOf(Areas, body(1)) < 0 AndAlso body(1) < &H80) Then Return Nothing
                 Dim offset As Integer = body(2) Or (CInt(body(3)) << 8)
                 Dim count As Integer = body(4) Or (CInt(body(5)) << 8)
                 If count > MaxCount Then Return Nothing
