@@ -37,8 +37,7 @@ Module Csetting
             Fa = InStr(Cmp, "=")
             If Fa > 0 Then
                 STR1 = Trim(Mid(Cmp, 1, Fa - 1))
-                ' STR2 is cut from the lowercased line, so UpDataLoad and Path values are kept in
-                ' lower case.
+                ' STR2 is cut from the lowercased line; Str3 keeps the case, for UpDataLoad and Path.
                 STR2 = Trim(Mid(Cmp, Fa + 1, Cmp.Length - Fa))
                 Str3 = Trim(Mid(Str3, Fa + 1, Cmp.Length - Fa))
                 Select Case STR1
@@ -86,14 +85,14 @@ Module Csetting
                         End If
 
                     Case "updataload"
-                        UpDataLoad = Trim(STR2)
-                        AFISP.TextBox1.Text = Trim(STR2)
+                        UpDataLoad = Trim(Str3)
+                        AFISP.TextBox1.Text = Trim(Str3)
 
                     Case "version"
                         Version = UCase(STR2)
 
                     Case "path"
-                        Filepath = STR2
+                        Filepath = Str3
                     Case "comport"      '自動抓串口
                         If STR2.Length > 3 Then
                             ' Accepts values like "COM3"; "COM", "COM0" or "COMx" leave ComportINI
@@ -201,6 +200,7 @@ Module Csetting
     Public Sub SettingINI_save()
         Dim Setting As UInt32 = 0
         SetLang(Setting) = "[Run]"
+        If Modelname <> "" Then Setting += 1 : SetLang(Setting) = "ModelDF = " & Modelname
         If Langss <> "" Then
             Setting += 1
             SetLang(Setting) = "Language = " & Langss
@@ -232,7 +232,7 @@ Module Csetting
         Fa = Len(S)
         Sb = Val(S)
 
-        If Sb = 0 Then S = "0"
+        If Sb = 0 Then S = "0" : Fa = 1
         Select Case Fa
             Case Is < N
                 If Len(S) < N Then

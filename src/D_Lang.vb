@@ -999,7 +999,7 @@ Module D_Lang
                 .CB报警跳转信道.Items.Item(0) = LangStr(361)
             End If
 
-            If .CB报警模式.Items.Count >= 2 Then
+            If .CB报警模式.Items.Count >= 3 Then
                 .CB报警模式.Items.Item(0) = LangStr(463)
                 .CB报警模式.Items.Item(1) = LangStr(464)
                 .CB报警模式.Items.Item(2) = LangStr(465)

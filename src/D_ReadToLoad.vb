@@ -109,6 +109,7 @@ Module D_ReadToLoad
                 AFEMsetup_init()
                 AFEMsetup(EMDGV)
             Case LangStr(190)
+                AFmessageDGV_init()
                 AFmessagesetup(EMLDGV)
             Case Else
 

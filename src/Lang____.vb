@@ -2,8 +2,8 @@ Module Lang语言刷新
 	'刷新语言的过程，分别做了相同判断&全部刷其他
 	'用于语言切换--只刷新本frame底部的tab
 	Public Sub LLang刷新(LL As Integer,相同不刷新 As Boolean,刷新模式 As Integer)
-' Holds 101 saved LangStr indices; a 102nd matching tab throws, and the Catch keeps the ones
-' already saved.
+' Holds the LangStr index of the first 101 tabs, -1 for a tab that is no page; a 102nd tab
+' throws, and the Catch keeps the ones already saved.
 Dim TCindex(100) As Integer
 Dim TCcount As Integer
 Dim TCN As String
@@ -24,11 +24,11 @@ End If
         If TCcount >0 Then
         For i As Integer = 0 To TCcount-1
             TCN=.TC.TabPages.Item(i).Text
-            ' Negative means the caption is not a channel item, so it is not saved.
+            ' Negative means the caption is not a channel item, so that tab is not restored.
             TCTPC = .TCTPcheck(TCN) '检查一下是否是频道项目
+            TCindex(i) = TCTPC
             If TCTPC>-1 Then
-                TCindex(TCsaved) = TCTPC
-                TCsaved+=1
+                TCsaved = i + 1
             End If
         Next
         End If
@@ -69,9 +69,9 @@ End Select
         If TCsaved>0 Then
             Try
                 For i As Integer = 0 To TCsaved-1
-                    ' Saved indices are packed, so the i-th matching caption is rewritten in the
-                    ' new language onto tab i. An exception stops the rest of the restore.
-                    My.Forms.AF.TC.TabPages.Item(i).Text = LangStr(TCindex(i)) '恢复TAB语言
+                    ' Each saved index is rewritten in the new language onto its own tab. An
+                    ' exception stops the rest of the restore.
+                    If TCindex(i) > -1 Then My.Forms.AF.TC.TabPages.Item(i).Text = LangStr(TCindex(i)) '恢复TAB语言
                 Next
             Catch ex As Exception
                 TCsaved=0

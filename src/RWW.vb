@@ -15,8 +15,8 @@ Module RWW
 	End Sub
 
 	''' <summary>
-	''' Stages run in this order. An exception in any stage returns False, and later buffers keep
-	''' their previous contents.
+	''' Stages run in this order. An exception or a False result in any stage returns False, and
+	''' later buffers keep their previous contents.
 	''' </summary>
 	Public Function DataToWrite() As Boolean
 		Try
@@ -25,16 +25,18 @@ Module RWW
 			Return False
 		End Try
 		Try
-			Call 回存WW02_E7()
+			Runcode = 回存WW02_E7()
 		Catch ex As Exception
 			Return False
 		End Try
+		If Not Runcode Then Return False
 
 		Try
-			回存WW04()
+			Runcode = 回存WW04()
 		Catch ex As Exception
 			Return False
 		End Try
+		If Not Runcode Then Return False
 
 		Try
 			' Channel-group records end at byte 8015 (16 + 200 * 40), so the band table starts
@@ -68,12 +70,14 @@ Module RWW
 		Catch ex As Exception
 			Return False
 		End Try
+		If Not Runcode Then Return False
 
 		Try
 			Runcode = 回存WWML_短信()
 		Catch ex As Exception
 			Return False
 		End Try
+		If Not Runcode Then Return False
 		Return True
 	End Function
 End Module

@@ -87,15 +87,14 @@ ErrorHandler:
     ''' </summary>
     Sub ComList_set()
         Dim i As Integer
-        Dim LL1 As Integer
+        Dim LL1 As Integer = -1
         With AFcom
             .LTcom.Items.Clear()
             If Com可用清单n > 0 Then
                 For i = 1 To Com可用清单n
                     .LTcom.Items.Add(Com可用清单(i))
-                    ' LL1 starts at 0, so when ComportINI is not found the first entry is
-                    ' selected. On an empty list SelectedIndex throws and the catch skips that
-                    ' step.
+                    ' LL1 starts at -1, so when ComportINI is not found no entry is selected and
+                    ' the port is left as it is.
                     If Com可用清单(i) = ComportINI Then LL1 = i - 1
                 Next
             End If

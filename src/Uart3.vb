@@ -185,7 +185,7 @@ Module Uart3
         Dim BS As Boolean = False
         Dim LL1 As Integer = 0
 
-        Select Case ComListn
+        Select Case Com可用清单n
             Case 0
                 Exit Sub
             Case 1
@@ -373,9 +373,9 @@ Module Uart3
 
 HH1:
         S = CB.SelectedItem
-        ' With no selection, SelectedItem is Nothing, which compares equal to "" in VB, so nothing
-        ' is changed.
-        If S = "" Then Exit Sub
+        ' With no selection, SelectedItem is Nothing, which compares equal to "" in VB; neither it
+        ' nor the "None" placeholder changes anything.
+        If S = "" Or UCase(S) = "NONE" Then Forminit = False : Exit Sub
 
         ' The index from CB is reused for the other lists. This relies on all four lists being
         ' built from Com可用清单 in the same order.

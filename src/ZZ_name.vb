@@ -130,12 +130,12 @@ Module ZZ_name
         For I1 = 0 To II
             DD(Z, P + I1) = SS(I1)
         Next
-        ' Names under 14 units get a 00 00 end mark, then cells up to index 31 of row Z get 255.
-        ' "AB" gives II=3, end mark at 4 and 5, 255 at 6 to 31.
-        If II < 28 Then : DD(Z, II + 1) = 0 : DD(Z, II + 2) = 0 : II = II + 2
+        ' Names under 14 units get a 00 00 end mark, then cells up to P + 31 of row Z get 255.
+        ' "AB" gives II=3, end mark at P+4 and P+5, 255 at P+6 to P+31.
+        If II < 28 Then : DD(Z, P + II + 1) = 0 : DD(Z, P + II + 2) = 0 : II = II + 2
         End If
         If II < 31 Then
-            For I1 = II + 1 To 31 : DD(Z, I1) = 255 : Next
+            For I1 = II + 1 To 31 : DD(Z, P + I1) = 255 : Next
         End If
     End Sub
     ''' <summary>
@@ -165,11 +165,12 @@ Module ZZ_name
                 NS = Trim$(NS)
                 For k0 = 0 To NS.Length - 1
                     ' One byte per character from Asc; a code that does not fit a byte throws, and
-                    ' bytes already written stay.
+                    ' bytes already written stay. The failure is logged.
                     WW(P + k0) = Asc(Mid$(NS, k0 + 1, 1))
                 Next
             End If
         Catch ex As Exception
+            DSTFF(TVDebug, False, "STRtoWWX " & NS & " " & ex.Message, 0)
         End Try
     End Sub
     Public Sub STRtoWW(WW() As Byte, P As Integer, NS As String, L As Integer)
@@ -184,6 +185,7 @@ Module ZZ_name
                 Next
             End If
         Catch ex As Exception
+            DSTFF(TVDebug, False, "STRtoWW " & NS & " " & ex.Message, 0)
         End Try
     End Sub
 
@@ -197,7 +199,7 @@ Module ZZ_name
         SS = System.Text.Encoding.Unicode.GetBytes(NS)
         II = UBound(SS)
         LL = Len(NS)
-        Call IntToD(WW, P + 2, LL)
+        Call IntToD(WW, P - 2, LL)          '长度在名称前 2 字节 (记录 +2, 名称 +4)
         For k0 = 0 To II : WW(P + k0) = SS(k0) : Next
         Try
             If LL < 256 Then
@@ -224,8 +226,8 @@ Module ZZ_name
         II = UBound(SS)
         For k0 = 0 To II : WW(P + k0) = SS(k0) : Next
         ' Under 16 characters, a 00 00 end mark follows the name and 255 fills to offset 31. "AB"
-        ' gives bytes 0-3, 00 00 at 4-5, 255 at 6-31.
-        LL = Len(NS) : If LL < 16 Then
+        ' gives bytes 0-3, 00 00 at 4-5, 255 at 6-31. An empty name keeps its 32 bytes of 255.
+        LL = Len(NS) : If LL > 0 And LL < 16 Then
             WW(P + II + 1) = 0 : WW(P + II + 2) = 0
             For k0 = II + 3 To 31 : WW(P + k0) = 255 : Next
         End If

@@ -150,6 +150,7 @@ Module DCHA模拟信道
                 Case Else
             End Select
         Next
+        Forminit = False
     End Sub
     '=================================================
     '初始化模拟信道入口
@@ -792,7 +793,7 @@ Line10:
         With AFCA
             Forminit = True
             .CB信道编号.Items.Clear()
-            If CHAn = 0 Then Exit Sub
+            If CHAn = 0 Then Forminit = False : Exit Sub
             For k = 1 To CHAn
                 .CB信道编号.Items.Add(k)
             Next k

@@ -1,5 +1,6 @@
 Module DCHD数字信道
     Function AF6DGV1_INIT() As Object
+        Dim OK As Boolean = True
         Forminit = True
         SC_FREQ.Freqrange(F终止频率, F起始频率)
         With AF6数字信道1
@@ -7,8 +8,8 @@ Module DCHD数字信道
             Dim Z As Integer
             .DGV1.Rows.Clear()
             .CB信道编号.Items.Clear()
-            Try
-                For I = 0 To CHDn - 1
+            For I = 0 To CHDn - 1
+                Try
                     Z = CHDI(I)
                     AF6DGV1_add1(I, Z)
                     If WorkENC = True Then
@@ -16,12 +17,13 @@ Module DCHD数字信道
                         ' (encryption on) is set. Otherwise byte 61 is zeroed.
                         If (CH(Z, 60) And &H1) = 0 Then CH(Z, 61) = 0   ' 去除不适用密钥
                     End If
-                Next
-            Catch ex As Exception
-            End Try
+                Catch ex As Exception
+                    OK = False : DSTFS(TVDebug, True, "AF6DGV1 [" & I & "] " & ex.Message, 0)
+                End Try
+            Next
         End With
         Forminit = False
-        Return True
+        Return OK
     End Function
 
     Sub AF6DGV1_add1(I As Integer, Z As Integer)
@@ -623,7 +625,7 @@ Module DCHD数字信道
         Dim CW As Object
         With AF6数字信道1
 
-            CW = CH(ZD, 48)
+            CW = DDint(CH, ZD, 48)
             If CW > E4num Then
                 If TVDebug = True Then
                     Runng = "数字信道第" & ZD & "列::联系人序号出界 " & CW & ">" & E4num
@@ -644,7 +646,7 @@ Module DCHD数字信道
                 If CW = 0 Then
                     .LBcall.Text = ""
                 Else
-                    .LBcall.Text = LangStr(117 + E4TY(ZD))
+                    .LBcall.Text = LangStr(117 + E4TY(E4P(CW - 1)))
                 End If
                 Forminit = False
             End If
@@ -701,10 +703,10 @@ Module DCHD数字信道
             Try
                 CW = CH(ZD, 58)
                 If CW = 1 Then CW = 0
+                If CW > 1 Then CW = CW - 1
                 Forminit = True
                 D1 = E1Namebuf(E1P(CW))
                 .ToolTip1.SetToolTip(.CB扫描列表, D1)
-                If CW > 1 Then CW = CW - 1
                 .CB扫描列表.SelectedIndex = CW '
                 .LTScan.SelectedIndex = CW
                 .CK自动开始扫描.Enabled = VBL(CW)
@@ -809,8 +811,7 @@ Module DCHD数字信道
 
             Try
                 CW = DDint(CH, ZD, 50)
-                ' Out-of-range receive groups are only reported through Runcode. The function
-                ' itself always returns True.
+                ' Out-of-range receive groups set Runcode False, which the function returns.
                 If CW > E5num Then
                     Runcode = False
                 Else
@@ -831,7 +832,7 @@ Module DCHD数字信道
                 End If
             End If
         End With
-        Return True
+        Return Runcode
     End Function
     '加密数宇表
     Function E7_ListInit(BL As Boolean) As Boolean

@@ -28,6 +28,10 @@ Public Class SettingsTests
                Begin().Close4ToolStripMenuItem.PerformClick() '页面关闭后保存
                SaveNewOpen()
                Assert.Equal("SN-43", DDtoUniName(WW01, 224, 16))
+               Begin().PageOpen(Fs.AF1, 11)
+               Fs.AF1.TT序列号.Text = ""                      '序列号清空, 其后的硬件版本不变
+               SaveNewOpen()
+               Assert.Equal("HW1.0", Fs.AF1.TT硬件.Text)
            End Sub)
     End Sub
 
