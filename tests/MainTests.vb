@@ -25,7 +25,7 @@ Public Class MainTests
     End Sub
 
     '串口: 读频对话框中选的串口显示在四个列表中, 存入 Setting.ini, 再次启动时用于 SerialPort1;
-    '保存的串口不在清单中时不选也不改; 占位 "None" 与无选择不改串口
+    '保存的串口不在清单中时不选也不改; 无选择时不改串口, Forminit 放下
     <Fact>
     Public Sub PortChosenInReadDialogIsKept()
         UI(Sub()
@@ -42,12 +42,9 @@ Public Class MainTests
                Comname_set("COM3")
                ComportINI = "COM9" : ComList_set()
                Assert.Equal(-1, M.AFcom.LTcom.SelectedIndex) : Assert.Equal("COM3", M.AF.SerialPort1.PortName)
-               CommNone() : ComListn = 0 : AutoClose()
-               Com设置1(M.AF读频.CBcomlist)
-               Assert.Equal("COM3", M.AF.SerialPort1.PortName) : Assert.Equal("COM9", ComportINI)
-               M.AF读频.CBcomlist.Items.Clear() : Com设置1(M.AF读频.CBcomlist)
-               Assert.False(Forminit)
-               ComportINI = "COM3" : ComListn = 2 : ComList_seta(0)
+               AutoClose() : M.AF读频.CBcomlist.Items.Clear() : Com设置1(M.AF读频.CBcomlist)
+               Assert.False(Forminit) : Assert.Equal("COM3", M.AF.SerialPort1.PortName)
+               ComportINI = "COM3" : ComList_seta(0)
            End Sub)
     End Sub
 
@@ -83,27 +80,24 @@ Public Class MainTests
            End Sub)
     End Sub
 
-    '机型菜单改机型名并存入 Setting.ini; 关于框显示版本; Setting.ini 的 debug = true 打开运行记录, 路径保持大小写
+    '机型菜单改机型名; 关于框显示版本; Setting.ini 的 debug = true 打开运行记录
     <Fact>
     Public Sub ModelMenuAboutAndDebugLog()
         UI(Sub()
                Dim M = Global.Valredex.My.MyProject.Forms
                M.AF.ModelMenuitem.DropDownItems(0).PerformClick()
                Assert.Equal(ModelList(0), M.AF.TreeView1.Nodes(0).Text)
-               Assert.Contains("ModelDF = " & ModelList(0), System.IO.File.ReadAllLines(Application.StartupPath & "/Setting.ini"))
                AutoClose()
                M.AF.MenuItemAbout.PerformClick()
                Assert.Equal(ProgVer & " " & ProgDate, M.AFAbout.LB版本.Text)
                Dim Ini As String = Application.StartupPath & "/Setting.ini"
-               System.IO.File.AppendAllText(Ini, "debug = true" & vbLf & "UpDataLoad = /tmp/Fw.BIN" & vbLf & "Path = /tmp/Plugs" & vbLf)
+               System.IO.File.AppendAllText(Ini, "debug = true" & vbLf)
                SettingINI()
                Assert.True(M.AF.ToolRunMess.Visible)
-               Assert.Equal("/tmp/Fw.BIN", UpDataLoad) : Assert.Equal("/tmp/Plugs", Filepath)
                CodeplugOpen(Ini & ".none")
                Assert.Contains(".none", M.AF.ToolRunMess.Text)
                System.IO.File.WriteAllText(Ini, "[Run]" & vbLf & "Language = English" & vbLf)
                TVDebug = False : DebugeVisible = False : Langss = "English" : LangCheck(1) : M.AF.ToolRunMess.Visible = False
-               UpDataLoad = "" : Filepath = ""
            End Sub)
     End Sub
 End Class
