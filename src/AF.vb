@@ -1,8 +1,8 @@
 Public Class AF
     Inherits Form
     Friend WithEvents MenuStrip1 As New MenuStrip, ToolStrip1 As New ToolStrip
-    Friend WithEvents FileMenu As New ToolStripMenuItem, ToolStripTextBox1 As New ToolStripMenuItem, OpenToolStripMenuItem As New ToolStripMenuItem
-    Friend WithEvents SaveToolStripMenuItem As New ToolStripMenuItem, Close4ToolStripMenuItem As New ToolStripMenuItem, CloseOTHERMenuItem As New ToolStripMenuItem
+    Friend WithEvents FileMenu As New ToolStripMenuItem, NewToolStripMenuItem As New ToolStripMenuItem, OpenToolStripMenuItem As New ToolStripMenuItem
+    Friend WithEvents SaveToolStripMenuItem As New ToolStripMenuItem, CloseToolStripMenuItem As New ToolStripMenuItem, CloseOTHERMenuItem As New ToolStripMenuItem
     Friend WithEvents Setting As New ToolStripMenuItem, ToolStripCOM As New ToolStripMenuItem
     Friend WithEvents LChinese As New ToolStripMenuItem, LEnglish As New ToolStripMenuItem, L韩文 As New ToolStripMenuItem
     Friend WithEvents MenuProg As New ToolStripMenuItem, R读频 As New ToolStripMenuItem, W写频 As New ToolStripMenuItem
@@ -19,7 +19,7 @@ Public Class AF
     Public Sub New()
         Text = "Valredex"
         ClientSize = New Size(1220, 760)
-        FileMenu.DropDownItems.AddRange({ToolStripTextBox1, OpenToolStripMenuItem, SaveToolStripMenuItem, Close4ToolStripMenuItem, CloseOTHERMenuItem})
+        FileMenu.DropDownItems.AddRange({NewToolStripMenuItem, OpenToolStripMenuItem, SaveToolStripMenuItem, CloseToolStripMenuItem, CloseOTHERMenuItem})
         Setting.DropDownItems.AddRange({ToolStripCOM, LChinese, LEnglish, L韩文})
         MenuProg.DropDownItems.AddRange({R读频, W写频, ISPMenu, ClockMenu})
         ToolMenu.DropDownItems.AddRange({Toolchinese, ToolEnglish})
@@ -101,7 +101,7 @@ Public Class AF
         End Select
     End Sub
 
-    Private Sub TabClose(sender As Object, e As EventArgs) Handles Close4ToolStripMenuItem.Click
+    Private Sub TabClose(sender As Object, e As EventArgs) Handles CloseToolStripMenuItem.Click
         If TC.SelectedIndex < 0 Then Exit Sub
         TCremove(TC.SelectedIndex, TCTPcheck(TC.SelectedTab.Text))
     End Sub
@@ -155,7 +155,7 @@ Public Class AF
         ModelMenu_set()
         TreeView1.ExpandAll()
     End Sub
-    Private Sub New_Click(sender As Object, e As EventArgs) Handles ToolStripTextBox1.Click, NewToolStrip.Click
+    Private Sub New_Click(sender As Object, e As EventArgs) Handles NewToolStripMenuItem.Click, NewToolStrip.Click
         CodeplugNew()
     End Sub
     Private Sub Open_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click, OpenToolStripButton.Click

@@ -41,7 +41,7 @@ Module AF1_Setup基本信息
         End If
     End Sub
 
-    Public Function IDSSS1(D(,) As Byte, z As Integer, P1 As Integer) As Integer
+    Public Function DDtoID(D(,) As Byte, z As Integer, P1 As Integer) As Integer
         Dim DS As Integer = 1
         Try
             Dim b4 As Byte = D(z, P1 + 3)
@@ -66,9 +66,9 @@ Module AF1_Setup基本信息
         Return DS
     End Function
     ''' <summary>
-    ''' Same as IDSSS1 but for a one-dimensional buffer. A bad index or bad text also returns 1.
+    ''' Same as DDtoID but for a one-dimensional buffer. A bad index or bad text also returns 1.
     ''' </summary>
-    Public Function IDSSS(D() As Byte, P1 As Integer) As Integer
+    Public Function WWtoID(D() As Byte, P1 As Integer) As Integer
         Dim DS As Integer = 1
         Try
             Dim b4 As Byte = D(P1 + 3)

@@ -33,7 +33,7 @@ Public Class AFCA
     Friend WithEvents ColumnRxOnly As New DataGridViewTextBoxColumn
     Friend WithEvents ColumnScan As New DataGridViewTextBoxColumn
     Friend WithEvents ColumnTxFreq As New DataGridViewTextBoxColumn
-    Friend WithEvents ColumnaAlias As New DataGridViewTextBoxColumn
+    Friend WithEvents ColumnAlias As New DataGridViewTextBoxColumn
     Friend WithEvents DGV As New DataGridView
     Friend WithEvents GB1 As New GroupBox
     Friend WithEvents GB2 As New GroupBox
@@ -78,7 +78,7 @@ Public Class AFCA
     Friend WithEvents UP预告警时间 As New NumericUpDown
 
     Public Sub New()
-        DGV.Columns.AddRange(ColumnNo, ColumnaAlias, ColumnRxFreq, ColumnTxFreq, ColumnPower, ColumnRxOnly, ColumnRxtone, ColumnTxtone, ColumnScan)
+        DGV.Columns.AddRange(ColumnNo, ColumnAlias, ColumnRxFreq, ColumnTxFreq, ColumnPower, ColumnRxOnly, ColumnRxtone, ColumnTxtone, ColumnScan)
         控件布局(Me, DGV, GroupBox1, LB信道编号, CB信道编号, LB信道别名, TT信道别名, LB信道间隔, CB信道间隔, CK只接收, CK脱网, CK耳语, LB扫描漫游列表, CB扫描列表A, CK自动开始扫描, GBGS, BNadd, BNdel, Panel2,
             GB1, LB接收频率, CB接收频率, UP接收频率, LB亚音解码, CB亚音解码, LB接收静噪模式, CB接收静噪模式, CK尾音消除, LB亚音频尾音消除, CB亚音频尾音消除, CBTailHZ, CK频率同步, Ck亚音同步, LB偏移, BNcopyR, BNcopyT,
             GB2, LB发射频率, CB发射频率, UP发射频率, LB亚音编码, CB亚音编码, LB功率级别, CB功率级别A, LB发射允许条件, CB发射允许条件,

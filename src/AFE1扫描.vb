@@ -46,7 +46,7 @@ Public Class AFE1扫描
     '列表表: 选中列表, 改名 (表格中编辑名称, 信道表中同名一并更改)
     Private Sub DGV_SelectionChanged(sender As Object, e As EventArgs) Handles DGV.SelectionChanged
         If Forminit Or DGV.CurrentRow Is Nothing Then Exit Sub
-        AFE1setup1(False, DGV.CurrentRow.Index) : E1BN控件状态更新(E1mbmax)
+        AFE1setup(False, DGV.CurrentRow.Index) : E1BN控件状态更新(E1mbmax)
     End Sub
     Private Sub DGV_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Forminit Then Exit Sub
@@ -62,7 +62,7 @@ Public Class AFE1扫描
         E1Namebuf(K) = NS : E1Mn(K) = 1 : E1M(K, 0) = 0
         For M As Integer = D6Pri To D6ScanCfg : Scan(K, M) = 0 : Next
         Scan(K, D6PriSweepTime) = 2 : Scan(K, D6HangTime) = 5
-        AFE1setup1(True, E1num - 1) : E1BN控件状态更新(E1mbmax)
+        AFE1setup(True, E1num - 1) : E1BN控件状态更新(E1mbmax)
     End Sub
     '删除列表: 信道的扫描列表号 (数字 58, 模拟 54) 随之重排, 指向被删列表的改为无
     Private Sub BNdel_Click(sender As Object, e As EventArgs) Handles BNdel.Click
@@ -71,7 +71,7 @@ Public Class AFE1扫描
         CHDvalueset(58, 1, E1DGV + 1, 0, 0, LangNone)
         CHAvalueset(54, 1, E1DGV + 1, 0, 0, LangNone)
         Forminit = False
-        AFE1setup1(True, E1DGV) : E1BN控件状态更新(E1mbmax)
+        AFE1setup(True, E1DGV) : E1BN控件状态更新(E1mbmax)
     End Sub
     '插入: 选中的可用信道加为成员; 移动: 移除选中的成员 (第 0 行当前信道除外)
     Private Sub BNIns_Click(sender As Object, e As EventArgs) Handles BNIns.Click
@@ -79,7 +79,7 @@ Public Class AFE1扫描
         Dim K As Integer = E1P(E1DGV)
         E1M(K, E1Mn(K)) = Scan_GetCHno(2, DGV3.CurrentRow.Cells(0).Value)
         E1Mn(K) += 1
-        AFE1setup1(False, E1DGV) : E1BN控件状态更新(E1mbmax)
+        AFE1setup(False, E1DGV) : E1BN控件状态更新(E1mbmax)
     End Sub
     Private Sub BNMove_Click(sender As Object, e As EventArgs) Handles BNMove.Click
         If Forminit OrElse DGVM.CurrentRow Is Nothing OrElse DGVM.CurrentRow.Index = 0 Then Exit Sub
@@ -88,14 +88,14 @@ Public Class AFE1扫描
         For Each P As Integer In {D6PriChannel1, D6PriChannel2, D6DesigndTXChannel}
             If DDint(Scan, K, P) = Z Then IntToDD(Scan, K, P, 0)
         Next
-        AFE1setup1(False, E1DGV) : E1BN控件状态更新(E1mbmax)
+        AFE1setup(False, E1DGV) : E1BN控件状态更新(E1mbmax)
     End Sub
     '优先信道: 选中的成员 (第 0 行为无)
     Private Sub BNPriority_Click(sender As Object, e As EventArgs) Handles BNPriority1.Click, BNPriority2.Click
         If Forminit OrElse DGVM.CurrentRow Is Nothing Then Exit Sub
         Dim K As Integer = E1P(E1DGV)
         IntToDD(Scan, K, If(sender Is BNPriority1, D6PriChannel1, D6PriChannel2), E1M(K, DGVM.CurrentRow.Index))
-        AFE1setup1(False, E1DGV)
+        AFE1setup(False, E1DGV)
     End Sub
     Private Sub CB回复信道_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB回复信道.SelectedIndexChanged
         If Forminit Then Exit Sub

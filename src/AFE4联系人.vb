@@ -77,7 +77,7 @@ Public Class AFE4联系人
         Dim R As Integer = E4DGV
         列表移除(E4P, E4z, E4num, R)
         CHDvalueset(48, 2, R + 1, 0, 0, "")
-        移除成员1(R + 1)
+        接收组移除成员(R + 1)
         KL移除(1, R + 1)
         E5空组删除()
         AFE4setup(True, R)

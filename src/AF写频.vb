@@ -13,7 +13,7 @@ Public Class AF写频
         CK结束提示.Checked = True
     End Sub
     Private Sub AF写频_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        TT本机ID.Text = IDSSS(WW03, P3本机ID数字)
+        TT本机ID.Text = WWtoID(WW03, P3本机ID数字)
     End Sub
     Private Sub CBcomlist_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBcomlist.SelectedIndexChanged
         If Not Forminit Then Com设置1(CBcomlist)
@@ -21,14 +21,14 @@ Public Class AF写频
     '本机ID 写入 WW03
     Private Sub BNCodedone_Click(sender As Object, e As EventArgs) Handles BNCodedone.Click
         Dim V As Long = Val(TT本机ID.Text)
-        If V < 1 Or V > IDmax Then TT本机ID.Text = IDSSS(WW03, P3本机ID数字) : Exit Sub
+        If V < 1 Or V > IDmax Then TT本机ID.Text = WWtoID(WW03, P3本机ID数字) : Exit Sub
         IDtoWW(WW03, P3本机ID数字, V)
     End Sub
     Private Sub BNok_Click(sender As Object, e As EventArgs) Handles BNok.Click
         BNok.Enabled = False
         Runcode = 写频(CKID自动增1.Checked, CK时钟同步.Checked)
         BNok.Enabled = True
-        TT本机ID.Text = IDSSS(WW03, P3本机ID数字)
+        TT本机ID.Text = WWtoID(WW03, P3本机ID数字)
         If Runcode And CK结束提示.Checked Then MsgBox.FormMsgBox(LangStr(500), 213, LangStr(142) & " OK")
         If Runcode And CK结束后离开.Checked Then Close()
     End Sub

@@ -5,20 +5,20 @@ Module Csetting
     Public DebugeVisible As Boolean = False      'false不显示debug
 
     Public LS(3, 2000) As String '[向量] :(0TBN/1HEX/2DEC,起始点)
-    Public SetLang(1000) As String, SetINI(1000) As String, ComportINI As String = ""
+    Public SettingLines(1000) As String, SetINI(1000) As String, ComportINI As String = ""
     Public Version As String = "1.0.0.0"
     Public UpDataLoad As String, Filepath As String
 
     Public Sub SettingINI()
         Dim Xn As Integer
-        Dim Learnfile As String
-        Learnfile = Application.StartupPath & "\Setting.ini"
-        If Dir(Learnfile) = Nothing Then
-            Setting重建(SetLang, Setnum)
+        Dim INIfile As String
+        INIfile = Application.StartupPath & "\Setting.ini"
+        If Dir(INIfile) = Nothing Then
+            Setting重建(SettingLines, Setnum)
         End If
         Try
-            ' On a load failure the loop still walks the first Setnum entries of SetLang.
-            Runcode = File.FileLoad(Learnfile, SetLang, Setnum)
+            ' On a load failure the loop still walks the first Setnum entries of SettingLines.
+            Runcode = File.FileLoad(INIfile, SettingLines, Setnum)
         Catch ex As Exception
             Runcode = False
         End Try
@@ -28,7 +28,7 @@ Module Csetting
         Dim Cmp As String, STR1 As String, STR2 As String, Fa As Integer, Str3 As String
         ComportINI = ""
         For Xn = 0 To Setnum - 1
-            Cmp = Trim(SetLang(Xn))
+            Cmp = Trim(SettingLines(Xn))
             If Cmp = "" Then Continue For
             Str3 = Cmp
             Cmp = Cmp.ToLower
@@ -130,10 +130,10 @@ Module Csetting
         AF.ModelMenuitem.DropDownItems.Clear()
         For Each S As String In ModelList
             If S = "" Then Continue For
-            AddHandler AF.ModelMenuitem.DropDownItems.Add(S).Click, AddressOf OPENMenuitem_click
+            AddHandler AF.ModelMenuitem.DropDownItems.Add(S).Click, AddressOf ModelMenuitem_click
         Next
     End Sub
-    Private Sub OPENMenuitem_click(sender As System.Object, e As System.EventArgs)
+    Private Sub ModelMenuitem_click(sender As System.Object, e As System.EventArgs)
         Dim CMDD As String
         CMDD = sender.text
         Modelname = CMDD
@@ -141,8 +141,8 @@ Module Csetting
         LS(1, 10) = Modelname
         LS(2, 10) = Modelname
         AF.TreeView1.Nodes.Item(0).Text = Modelname
-        AF1.TTMcuMode.Text = Modelname
-        SetLang(0) = "ModelDF= " & Modelname
+        AF1.TT对讲机类型.Text = Modelname
+        SettingLines(0) = "ModelDF= " & Modelname
         SettingINI_save()
     End Sub
 
@@ -194,32 +194,32 @@ Module Csetting
 
     End Sub
     ''' <summary>
-    ''' Rebuilds SetLang from index 0 and resets Setnum, so any other loaded lines are dropped from
+    ''' Rebuilds SettingLines from index 0 and resets Setnum, so any other loaded lines are dropped from
     ''' the file.
     ''' </summary>
     Public Sub SettingINI_save()
         Dim Setting As UInt32 = 0
-        SetLang(Setting) = "[Run]"
-        If Modelname <> "" Then Setting += 1 : SetLang(Setting) = "ModelDF = " & Modelname
+        SettingLines(Setting) = "[Run]"
+        If Modelname <> "" Then Setting += 1 : SettingLines(Setting) = "ModelDF = " & Modelname
         If Langss <> "" Then
             Setting += 1
-            SetLang(Setting) = "Language = " & Langss
+            SettingLines(Setting) = "Language = " & Langss
         End If
         ' The debug line is written back only when the file had a debug entry, so a missing one
         ' stays missing.
         If DebugeVisible = True Then
             Setting += 1
-            SetLang(Setting) = DEbugWrite
+            SettingLines(Setting) = DEbugWrite
         End If
         Setting += 1
-        SetLang(Setting) = "UpDataLoad = " & UpDataLoad
+        SettingLines(Setting) = "UpDataLoad = " & UpDataLoad
         Setting += 1
-        SetLang(Setting) = "Path = " & Filepath
+        SettingLines(Setting) = "Path = " & Filepath
         Setting += 1
-        SetLang(Setting) = "Comport = " & ComportINI
+        SettingLines(Setting) = "Comport = " & ComportINI
         Setnum = Setting + 1
         Dim filename As String = Application.StartupPath & "\Setting.ini"
-        FileSave11(filename, SetLang, Setting + 1, True)
+        FileSave11(filename, SettingLines, Setting + 1, True)
     End Sub
 
     ''' <summary>

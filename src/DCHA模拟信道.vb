@@ -344,7 +344,7 @@ Module DCHA模拟信道
                 ' This model has only one scan list plus "none", so any index above 1 is shown as
                 ' 0.
                 If Oz1 > 1 Then
-                    DSTFF(TVDebug, True, "模拟信道 数据第" & CHN & "列 扫描序号>1! 已修改=0", 0)
+                    运行记录用时(TVDebug, True, "模拟信道 数据第" & CHN & "列 扫描序号>1! 已修改=0", 0)
                     Oz1 = 0
                 End If
                 Forminit = True
@@ -380,7 +380,7 @@ Module DCHA模拟信道
                 Runcode = ListBox刷新1(.LTScan, LangNone, E1P, E1Namebuf, E1num)
 Line10:
             Catch ex As Exception
-                If TVDebug Then DSTFS(TVDebug, True, "扫描列表 建表异常", 0)
+                If TVDebug Then 运行记录(TVDebug, True, "扫描列表 建表异常", 0)
             End Try
             LL = .CB扫描列表A.ItemHeight * (E1num + 2)
             Try
@@ -421,7 +421,7 @@ Line10:
                 End If
             Catch ex As Exception
                 If TVDebug = True Then
-                    DSTFS(TVDebug, True, "扫描列表 序号异常", 0)
+                    运行记录(TVDebug, True, "扫描列表 序号异常", 0)
                     MsgBox.FormMsgBox(LangStr(500), 213, "扫描列表 序号异常")
                     Forminit = False
                 End If
@@ -433,19 +433,19 @@ Line10:
     End Function
     'P1 P4   12.5K 25K 步长
     Sub FreqStepKHZ(ByVal BW As Integer)
-        Dim Ii As Double = 0.0125   'MHz
-        If BW = 1 Then Ii = 0.025
+        Dim StepMHz As Double = 0.0125   'MHz
+        If BW = 1 Then StepMHz = 0.025
         With AFCA
-            .UP接收频率.Increment = Ii
-            .UP发射频率.Increment = Ii
-            .UPDrxfreq.Increment = Ii
-            .UPDTxfreq.Increment = Ii
+            .UP接收频率.Increment = StepMHz
+            .UP发射频率.Increment = StepMHz
+            .UPDrxfreq.Increment = StepMHz
+            .UPDTxfreq.Increment = StepMHz
         End With
         With AF6数字信道1
-            .UP接收频率.Increment = Ii
-            .UP发射频率.Increment = Ii
-            .UPDrxfreq.Increment = Ii
-            .UPDtxfreq.Increment = Ii
+            .UP接收频率.Increment = StepMHz
+            .UP发射频率.Increment = StepMHz
+            .UPDrxfreq.Increment = StepMHz
+            .UPDtxfreq.Increment = StepMHz
         End With
     End Sub
 
@@ -492,7 +492,7 @@ Line10:
                 Return 0
             End If
         End If
-        ' The top two bits pick the table: 00 is CTCSS, &H80 is CDCSS, &HC0 is Ccdss, and &H40
+        ' The top two bits pick the table: 00 is CTCSS, &H80 is CDCSS, &HC0 is inverted CDCSS, and &H40
         ' falls through to 0. Example: bytes &H23,&H81 give code &H123 = 291, looked up in
         ' CdcssIndex.
         CN = od And &HC0
@@ -505,14 +505,14 @@ Line10:
                 Toneindex = Form初始化.CdcssIndex(Hb * 256 + I)
             Case &HC0
                 Hb = od And &HF
-                Toneindex = Form初始化.CcdssIndex(Hb * 256 + I)
+                Toneindex = Form初始化.CdcssInvIndex(Hb * 256 + I)
             Case Else
                 Toneindex = 0
         End Select
         ' A code not found in its table is stored as 255,63. The next call turns that into
         ' 255,255, so an unknown tone always ends up as off, index 0.
         If Toneindex = 0 Then
-            DSTFF(TVDebug, True, "亚音数值出界" & od & "," & I, 0)
+            运行记录用时(TVDebug, True, "亚音数值出界" & od & "," & I, 0)
             CH(z, J + 1) = 63
             CH(z, J) = 255
             Return 0

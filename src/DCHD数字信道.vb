@@ -18,7 +18,7 @@ Module DCHD数字信道
                         If (CH(Z, 60) And &H1) = 0 Then CH(Z, 61) = 0   ' 去除不适用密钥
                     End If
                 Catch ex As Exception
-                    OK = False : DSTFS(TVDebug, True, "AF6DGV1 [" & I & "] " & ex.Message, 0)
+                    OK = False : 运行记录(TVDebug, True, "AF6DGV1 [" & I & "] " & ex.Message, 0)
                 End Try
             Next
         End With
@@ -345,7 +345,7 @@ Module DCHD数字信道
                 If CX > E4num Then
                     If TVDebug = True Then
                         Runng = "第" & SN & "列:联系人序号出界" & CX & "," & E4num
-                        DSTFS(TVDebug, True, Runng, 0)
+                        运行记录(TVDebug, True, Runng, 0)
                         MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
                     End If
                 Else
@@ -366,7 +366,7 @@ Module DCHD数字信道
             Catch ex As Exception
                 If TVDebug = True Then
                     Runng = "接收组列表序号出界"
-                    DSTFS(TVDebug, True, Runng, 0)
+                    运行记录(TVDebug, True, Runng, 0)
                     MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
                 End If
             End Try
@@ -397,7 +397,7 @@ Module DCHD数字信道
                 .CB紧急报警系统.SelectedIndex = KC
             Catch ex As Exception
                 Runng = "第" & KC & "列:紧急报警系统序号出界" & KC & "," & E4num
-                DSTFS(TVDebug, True, Runng, 0)
+                运行记录(TVDebug, True, Runng, 0)
                 If TVDebug = True Then MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
             End Try
             Forminit = True
@@ -447,7 +447,7 @@ Module DCHD数字信道
 
             Catch ex As Exception
                 Runng = "第" & KC & "列:扫描列表序号出界" & KC & "," & E4num
-                DSTFS(TVDebug, True, Runng, 0)
+                运行记录(TVDebug, True, Runng, 0)
                 If TVDebug = True Then MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
             End Try
 
@@ -562,7 +562,7 @@ Module DCHD数字信道
             Try
                 ComboBox刷新1(.CB紧急报警系统, LangNone, EMP, EMNamebuf, EMnum)
             Catch ex As Exception
-                DSTFS(TVDebug, True, "紧急报警列表 建表异常", 0)
+                运行记录(TVDebug, True, "紧急报警列表 建表异常", 0)
                 Return
             End Try
 
@@ -579,7 +579,7 @@ Module DCHD数字信道
                     Dim CW As Object = CH(ZD, 56)
                     If CW > EMnum Then
                         Runng = "第" & CW & "列:警急报警列表序号出界 " & CW & ">" & EMnum
-                        DSTFS(TVDebug, True, Runng, 0)
+                        运行记录(TVDebug, True, Runng, 0)
                         If TVDebug = True Then MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
                     Else
                         Forminit = True
@@ -600,7 +600,7 @@ Module DCHD数字信道
                 ComboBox刷新1(.CB发射联系人, LangNone, E4P, E4Namebuf, E4num)
                 ListBox刷新1(.LTTxContact, LangNone, E4P, E4Namebuf, E4num)
             Catch ex As Exception
-                If TVDebug = True Then DSTFS(TVDebug, True, "联系人列表 下拉清单异常", 0)
+                If TVDebug = True Then 运行记录(TVDebug, True, "联系人列表 下拉清单异常", 0)
             End Try
             Try
                 K = .CB发射联系人.ItemHeight
@@ -629,7 +629,7 @@ Module DCHD数字信道
             If CW > E4num Then
                 If TVDebug = True Then
                     Runng = "数字信道第" & ZD & "列::联系人序号出界 " & CW & ">" & E4num
-                    DSTFS(TVDebug, True, Runng, 0)
+                    运行记录(TVDebug, True, Runng, 0)
                     MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
                 End If
             Else
@@ -638,7 +638,7 @@ Module DCHD数字信道
                     .CB发射联系人.SelectedIndex = CW
                 Catch ex As Exception
                     If TVDebug = True Then
-                        DSTFS(TVDebug, True, "联系人列表 序号异常", 0)
+                        运行记录(TVDebug, True, "联系人列表 序号异常", 0)
                         MsgBox.FormMsgBox(LangStr(500), &HD5, "联系人列表 序号异常")
                     End If
                 End Try
@@ -732,7 +732,7 @@ Module DCHD数字信道
 
                 End Select
             Catch ex As Exception
-                If TVDebug = True Then DSTFS(TVDebug, True, "扫描列表 下拉清单异常", 0)
+                If TVDebug = True Then 运行记录(TVDebug, True, "扫描列表 下拉清单异常", 0)
             End Try
             Try
                 Dim J As Integer = .CB扫描列表.ItemHeight * (E1num + 2)
@@ -770,7 +770,7 @@ Module DCHD数字信道
                 .CK自动开始扫描.Enabled = VBL(CW)
             Catch ex As Exception
                 If TVDebug = True Then
-                    DSTFS(TVDebug, True, "扫描列表 序号异常", 0)
+                    运行记录(TVDebug, True, "扫描列表 序号异常", 0)
                     MsgBox.FormMsgBox(LangStr(500), &HD5, "扫描列表 序号异常")
                 End If
                 Return False
@@ -785,7 +785,7 @@ Module DCHD数字信道
                 Runcode = ComboBox刷新1(.CB接收组列表, LangNone, E5P, E5Namebuf, E5num)
                 Runcode = ListBox刷新1(.LTRxGroup, LangNone, E5P, E5Namebuf, E5num)
             Catch ex As Exception
-                DSTFS(TVDebug, True, "接收组列表 建表异常", 0)
+                运行记录(TVDebug, True, "接收组列表 建表异常", 0)
             End Try
             Try
                 .CB接收组列表.DropDownHeight = .CB接收组列表.ItemHeight * (E5num + 2)
@@ -828,7 +828,7 @@ Module DCHD数字信道
                 If TVDebug = True Then
                     Runng = "数字信道: 第" & CW & "接收组列表序号出界. " & CW & ">" & E5num
                     MsgBox.FormMsgBox(LangStr(500), &HD5, Runng)
-                    DSTFS(TVDebug, True, Runng, 0)
+                    运行记录(TVDebug, True, Runng, 0)
                 End If
             End If
         End With
@@ -844,7 +844,7 @@ Module DCHD数字信道
             Try
                 Runcode = ComboBox刷新1(.CB加密密钥, LangNone, E7P, E7Namebuf, E7num)
             Catch ex As Exception
-                DSTFS(TVDebug, True, "加密列表 建表异常", 0)
+                运行记录(TVDebug, True, "加密列表 建表异常", 0)
                 Return False
             End Try
             If BL Then
@@ -928,7 +928,7 @@ Module DCHD数字信道
     ''' pointing at the same entries: members {2,5,7} with 5 deleted become {2,6}. EXM holds 16
     ''' entries, so a group must not hold more than 16 members.
     ''' </summary>
-    Sub 移除成员1(DELno As Integer)
+    Sub 接收组移除成员(DELno As Integer)
         Dim Z, K, J, M As Integer
         Dim EXM(15) As Integer
         Dim KO As Integer
@@ -1026,7 +1026,7 @@ Module DCHD数字信道
             .ListBox1.Items.Clear()
             For I = 0 To E4num - 1
                 Z = E4P(I)
-                .ListBox1.Items.Add(No33(I + 1, 3) & " " & No22(E4Namebuf(Z), 27) & No33(Z, 3))
+                .ListBox1.Items.Add(定宽数字(I + 1, 3) & " " & 定宽文字(E4Namebuf(Z), 27) & 定宽数字(Z, 3))
 
             Next
         End With

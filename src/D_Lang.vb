@@ -30,7 +30,7 @@ Module D_Lang
             .MenuItemAbout.Text = LangStr(6) & ".."
 
             ' 菜单 语音反馈菜单
-            .ToolStripTextBox1.Text = LangStr(92)
+            .NewToolStripMenuItem.Text = LangStr(92)
             .OpenToolStripMenuItem.Text = LangStr(93)
             .SaveToolStripMenuItem.Text = LangStr(94)
 
@@ -50,7 +50,7 @@ Module D_Lang
 
             .CloseOTHERMenuItem.Text = LangStr(46)
 
-            .Close4ToolStripMenuItem.Text = LangStr(432)
+            .CloseToolStripMenuItem.Text = LangStr(432)
             '工作条 主菜单
             .NewToolStrip.Text = LangStr(92)
             .OpenToolStripButton.Text = LangStr(93)
@@ -650,7 +650,7 @@ Module D_Lang
         With AFCA
             .Label2.Text = LangStr(149)
             .ColumnNo.HeaderText = LangStr(269)
-            .ColumnaAlias.HeaderText = LangStr(270)
+            .ColumnAlias.HeaderText = LangStr(270)
             .ColumnRxFreq.HeaderText = LangStr(271)
             .ColumnTxFreq.HeaderText = LangStr(267)
             .ColumnPower.HeaderText = LangStr(272)
@@ -773,13 +773,13 @@ Module D_Lang
                 ' 65 gives 1, so the cell shows text 513. A byte of 1 gives 0, which shows text
                 ' 514.
                 Dim k As Object = (CHTY And 64) \ 64
-                Dim Douout As String = LangStr(514)
+                Dim RxOnlyText As String = LangStr(514)
                 If k = 1 Then
-                    Douout = LangStr(513)
+                    RxOnlyText = LangStr(513)
                 End If
                 ' Column 5 gets the same two texts as LTrxonly items 1 and 0, so the cell text
                 ' matches one of the list entries in the current language.
-                AFCA.DGV(5, D).Value = Douout
+                AFCA.DGV(5, D).Value = RxOnlyText
             Next
         End If
     End Sub

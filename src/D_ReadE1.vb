@@ -72,7 +72,7 @@ Module D_ReadE1
     ''' <summary>
     ''' 扫描页: BL 时重建列表表; 显示第 L 行列表的成员 (DGVM, 第 0 行为当前信道), 可加信道与 Scan 的 D6 设置
     ''' </summary>
-    Public Function AFE1setup1(BL As Boolean, L As Integer) As Boolean
+    Public Function AFE1setup(BL As Boolean, L As Integer) As Boolean
         Forminit = True
         With AFE1扫描
             If BL Then

@@ -122,7 +122,7 @@ Module D_ReadE4
                     .UP热麦克持续时间.Value = DataEM(K, EMJ热麦克持续时间)
                     .UP接收持续时间.Value = DataEM(K, EMJ接收持续时间)
                 Catch ex As Exception
-                    DSTFS(TVDebug, False, "AFEMsetup 第" & K & "列 " & ex.Message)
+                    运行记录(TVDebug, False, "AFEMsetup 第" & K & "列 " & ex.Message)
                 End Try
             End If
         End With

@@ -36,7 +36,7 @@ Module D_ReadToLoad
         ' Any exception from the E1 setup is swallowed, so the E1 button update and E7 setup still
         ' run.
         Try
-            Runcode = D_ReadE1.AFE1setup1(True, E1DGV)
+            Runcode = D_ReadE1.AFE1setup(True, E1DGV)
         Catch ex As Exception
         End Try
 
@@ -84,7 +84,7 @@ Module D_ReadToLoad
                 AFE0bnset()
             Case LangStr(16)
                 Dim RunCode As Boolean
-                D_ReadE1.AFE1setup1(True, E1DGV)
+                D_ReadE1.AFE1setup(True, E1DGV)
                 E1BN控件状态更新(16)
             Case LangStr(17)
                 AF6DGV1_INIT()

@@ -107,8 +107,8 @@ Module D_Setup设置
     Public Sub AFAsetup()
         Forminit = True
         With AFA
-            .UP本机ID数字.Value = IDSSS(WW03, P3本机ID数字)
-            .UP遥死解码源ID.Value = IDSSS(WW03, P3遥毙解码源ID)
+            .UP本机ID数字.Value = WWtoID(WW03, P3本机ID数字)
+            .UP遥死解码源ID.Value = WWtoID(WW03, P3遥毙解码源ID)
             .UP头帧.Value = WW03(P3头帧)
             .UP组呼保持时间.Value = WW03(P3组呼保持时间)
             .UP个呼保持时间.Value = WW03(P3个呼保持时间)

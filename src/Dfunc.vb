@@ -2,11 +2,11 @@ Module Dfunc
     ''' <summary>
     ''' 运行记录: 调试时 (Disp) 记入 AF.ToolRunMess, T 为起始 TickCount 时附用时 ms
     ''' </summary>
-    Public Sub DSTFF(Disp As Boolean, OK As Boolean, S As String, Optional T As Long = 0)
+    Public Sub 运行记录用时(Disp As Boolean, OK As Boolean, S As String, Optional T As Long = 0)
         If T > 0 Then S = S & " (" & (My.Computer.Clock.TickCount - T) & "ms)"
-        DSTFS(Disp, OK, S)
+        运行记录(Disp, OK, S)
     End Sub
-    Public Sub DSTFS(Disp As Boolean, OK As Boolean, S As String, Optional T As Long = 0)
+    Public Sub 运行记录(Disp As Boolean, OK As Boolean, S As String, Optional T As Long = 0)
         If Not Disp Then Exit Sub
         Try
             AF.ToolRunMess.AppendText(Format(Now, "HH:mm:ss ") & IIf(OK, "", "NG ") & S & vbCrLf)
@@ -53,7 +53,7 @@ Module Dfunc
     Public Function DDCheck(D(,) As Byte, Z As Integer, P As Integer, Min As Integer, Max As Integer, DF As Integer, Mess As String) As Integer
         Dim V As Integer = D(Z, P)
         If V < Min Or V > Max Then
-            DSTFF(TVDebug, False, Mess & " 第" & Z & "列 出界=" & V, 0)
+            运行记录用时(TVDebug, False, Mess & " 第" & Z & "列 出界=" & V, 0)
             D(Z, P) = DF : V = DF
         End If
         Return V
@@ -61,7 +61,7 @@ Module Dfunc
     Public Function CHCheckInt(D(,) As Byte, Z As Integer, P As Integer, Min As Integer, Max As Integer, DF As String) As Integer
         Dim V As Integer = DDint(D, Z, P)
         If V < Min Or V > Max Then
-            DSTFF(TVDebug, False, "第" & Z & "列 [" & P & "] 出界=" & V, 0)
+            运行记录用时(TVDebug, False, "第" & Z & "列 [" & P & "] 出界=" & V, 0)
             V = Val(DF) : IntToDD(D, Z, P, V)
         End If
         Return V
@@ -98,10 +98,10 @@ Module Dfunc
         Next
         Return True
     End Function
-    Public Function No22(S As String, N As Integer) As String
+    Public Function 定宽文字(S As String, N As Integer) As String
         Return Left(S & Space(N), N)
     End Function
-    Public Function No33(V As Integer, N As Integer) As String
+    Public Function 定宽数字(V As Integer, N As Integer) As String
         Return CStr(V).PadLeft(N)
     End Function
     Public Sub Sleep(ms As Integer)
@@ -134,7 +134,7 @@ Module Dfunc
     Public Sub E4IDtoWW04(Z As Integer, P As Integer)
         IDtoWW(WW04, P, E4ID(Z))
     End Sub
-    'ID 以 BCD 4字节 低字节在前 写入 (IDSSS 的逆运算)
+    'ID 以 BCD 4字节 低字节在前 写入 (WWtoID 的逆运算)
     Public Sub IDtoWW(D() As Byte, P As Integer, V As Long)
         Dim S As String = Format(V, "00000000")
         For I As Integer = 0 To 3
@@ -142,7 +142,7 @@ Module Dfunc
         Next
     End Sub
     '存档行: 标记 + 字节 P1..P2
-    Public Sub SSww1(D() As Byte, S As String, P1 As Integer, P2 As Integer, ByRef L As Integer, Disp As Boolean)
+    Public Sub ADDLine(D() As Byte, S As String, P1 As Integer, P2 As Integer, ByRef L As Integer, Disp As Boolean)
         L += 1
         File.WDAT(L) = S & Array_string(D, P1, P2)
     End Sub
@@ -157,7 +157,7 @@ Module Dfunc
             System.IO.File.WriteAllLines(Path, S)
             Return True
         Catch ex As Exception
-            DSTFF(TVDebug, False, Path & " " & ex.Message, 0)
+            运行记录用时(TVDebug, False, Path & " " & ex.Message, 0)
             If Disp Then FormMsgBox(LangStr(500), 213, ex.Message)
             Return False
         End Try

@@ -11,7 +11,7 @@ Module File
             Next
             Return True
         Catch ex As Exception
-            DSTFF(TVDebug, False, Path & " " & ex.Message, 0)
+            运行记录用时(TVDebug, False, Path & " " & ex.Message, 0)
             Return False
         End Try
     End Function

@@ -10,7 +10,7 @@ Module Form初始化
         &O516, &O523, &O526, &O532, &O546, &O565, &O606, &O612, &O624, &O627, &O631, &O632, &O654, &O662, &O664, &O703, &O712, &O723, &O731, &O732, &O734,
         &O743, &O754}
     '码值 -> 亚音列表序号 (0 = 无; CTCSS, CDCSS 正码, CDCSS 反码 依次排列)
-    Public CtcssIndex(4095), CdcssIndex(4095), CcdssIndex(4095) As Integer
+    Public CtcssIndex(4095), CdcssIndex(4095), CdcssInvIndex(4095) As Integer
     Public ToneList As New List(Of String)
 
     Sub New()
@@ -24,7 +24,7 @@ Module Form初始化
             ToneList.Add("D" & Oct(CDCSS(I)).PadLeft(3, "0"c) & "N")
         Next
         For I As Integer = 0 To CDCSS.Length - 1
-            CcdssIndex(CDCSS(I)) = ToneList.Count
+            CdcssInvIndex(CDCSS(I)) = ToneList.Count
             ToneList.Add("D" & Oct(CDCSS(I)).PadLeft(3, "0"c) & "I")
         Next
     End Sub

@@ -11,7 +11,7 @@
 Module Link
     Public Const BlockMax As Integer = 512
 
-    Public Function Send22A(CMD As Byte, ADDR As Integer, TD As Integer, RL As Integer, HexS As String, Name As String, Disp As Boolean, Data() As Byte) As Boolean
+    Public Function SendFrame(CMD As Byte, ADDR As Integer, TD As Integer, RL As Integer, HexS As String, Name As String, Disp As Boolean, Data() As Byte) As Boolean
         Dim F() As Byte = HexToBytes(HexS)
         Dim T0 As Long = My.Computer.Clock.TickCount
         For T As Integer = 1 To TRms
@@ -25,13 +25,13 @@ Module Link
                         If .BytesToRead > 0 Then N += .Read(Data, N, Math.Min(.BytesToRead, RL - N)) Else Sleep(1)
                     Loop
                     If N = RL AndAlso Data(0) = &H5F AndAlso Data(1) = &H5F AndAlso Data(4) = F(4) AndAlso Data(RL - 1) = &H55 Then
-                        DSTFF(Disp, True, Name & " " & Hex(ADDR) & " OK", T0)
+                        运行记录用时(Disp, True, Name & " " & Hex(ADDR) & " OK", T0)
                         Return True
                     End If
-                    DSTFF(Disp, False, Name & " " & Hex(ADDR) & " 回复 " & N & "/" & RL, T0)
+                    运行记录用时(Disp, False, Name & " " & Hex(ADDR) & " 回复 " & N & "/" & RL, T0)
                 End With
             Catch ex As Exception
-                DSTFF(Disp, False, Name & " " & ex.Message, T0)
+                运行记录用时(Disp, False, Name & " " & ex.Message, T0)
             End Try
             Sleep(TD)
         Next
@@ -63,7 +63,7 @@ Module Link
         Do While A <= D.Length
             Dim N As Integer = Math.Min(BlockMax, D.Length - A + 1)
             Dim Body() As Byte = {&H52, Area, A And 255, A \ 256, N And 255, N \ 256}
-            If Not Send22A(&H52, A, Twait, N + 11, Frame(Body), "读 " & HEXss(Area), TVDebug, Data) Then Return False
+            If Not SendFrame(&H52, A, Twait, N + 11, Frame(Body), "读 " & HEXss(Area), TVDebug, Data) Then Return False
             Array.Copy(Data, 10, D, A - 1, N)
             A += N : Sum += N
             PB.Value = Math.Min(Sum, PB.Maximum) : Application.DoEvents()
@@ -81,7 +81,7 @@ Module Link
             Dim Body(N + 5) As Byte
             Body(0) = &H57 : Body(1) = Area : IntToD(Body, 2, A) : IntToD(Body, 4, N)
             Array.Copy(D, A, Body, 6, N)
-            If Not Send22A(&H57, A, Twait, 11, Frame(Body), "写 " & HEXss(Area), TVDebug, Data) Then Return False
+            If Not SendFrame(&H57, A, Twait, 11, Frame(Body), "写 " & HEXss(Area), TVDebug, Data) Then Return False
             A += N : Sum += N
             PB.Value = Math.Min(Sum, PB.Maximum) : Application.DoEvents()
         Loop
@@ -90,7 +90,7 @@ Module Link
     Function ClockSet() As Boolean
         Dim Data(20) As Byte
         Dim Body() As Byte = System.Text.Encoding.ASCII.GetBytes("C" & WriteDate_Get())
-        Return Send22A(&H43, 0, Twait, 7, Frame(Body), "时钟", TVDebug, Data)
+        Return SendFrame(&H43, 0, Twait, 7, Frame(Body), "时钟", TVDebug, Data)
     End Function
     '对讲机的读写频密码 (D 为基址 15 的区 02), 启用时由 AFMA 询问
     Function PasswordCheck(D() As Byte) As Boolean
@@ -167,8 +167,8 @@ Module Link
         Next
         If Clock AndAlso Not ClockSet() Then Return LinkFail()
         ComCloseD(TVDebug)
-        If Not BN连接断开Click(AF写频.BNok, Twait, LangStr(142)) Then Return False
-        If IDadd Then IDtoWW(WW03, P3本机ID数字, IDSSS(WW03, P3本机ID数字) + 1)
+        If Not BN连接断开(AF写频.BNok, Twait, LangStr(142)) Then Return False
+        If IDadd Then IDtoWW(WW03, P3本机ID数字, WWtoID(WW03, P3本机ID数字) + 1)
         Read后界面更新()
         Return True
     End Function
@@ -189,13 +189,13 @@ Module Link
             If Not AreaWrite(&H80 + K, Part, 0, Part.Length - 1, AFISP.ProgressBar1, Sum) Then Return LinkFail(LangStr(134))
         Next
         ComCloseD(TVDebug)
-        Return BN连接断开Click(AFISP.BN升级, Twait, LangStr(134))
+        Return BN连接断开(AFISP.BN升级, Twait, LangStr(134))
     End Function
     '时钟同步
     Public Function 时钟同步() As Boolean
         If Not LinkOpen(AF写频.ProgressBar1, 1) Then Return False
         If Not ClockSet() Then Return LinkFail()
         ComCloseD(TVDebug)
-        Return BN连接断开Click(AF写频.BNok, Twait, LangStr(430))
+        Return BN连接断开(AF写频.BNok, Twait, LangStr(430))
     End Function
 End Module

@@ -3,7 +3,7 @@ Module MsgBox
     ''' 以 AFmsg 显示信息, 返回所按按钮 (FormMsgBoxbuttoncode)
     ''' </summary>
     Public Function FormMsgBox(Title As String, Code As Integer, Mess As String) As Integer
-        DSTFF(TVDebug, False, Mess, 0)
+        运行记录用时(TVDebug, False, Mess, 0)
         With AFmsg
             .Text = Title
             .LBmess.Text = Mess

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Module RW
-    Public Function BN连接断开Click(ByVal BN As System.Windows.Forms.Button, ByVal TD As Integer, ByVal SS As String) As Boolean
+    Public Function BN连接断开(ByVal BN As System.Windows.Forms.Button, ByVal TD As Integer, ByVal SS As String) As Boolean
         Runcode = ComOpenDS("", True)
         ' If the port does not open, nothing is sent and the port close below is skipped.
         If Runcode = False Then
@@ -23,7 +23,7 @@ Module RW
         End If
         ' The port is closed whether or not the disconnect succeeded.
         ComCloseD(False)
-        BN连接断开Click = Runcode
+        BN连接断开 = Runcode
     End Function
 
     Public Function ConnClose(ByVal DT As Integer, ByVal Mss As String) As Boolean '连接断开
@@ -36,12 +36,12 @@ Module RW
 
         Try
             JS1 = My.Computer.Clock.TickCount
-            ConnClose = Send22A(SC.SC断开, 0, DT, 19, "5F 5F 0D 00 00 26 00 23 02 00 51 11 01 00 00 FF FF 55", "连接断开", TVDebug, Data) '连接断开
+            ConnClose = SendFrame(SC.SC断开, 0, DT, 19, "5F 5F 0D 00 00 26 00 23 02 00 51 11 01 00 00 FF FF 55", "连接断开", TVDebug, Data) '连接断开
         Catch ex As Exception
             ConnClose = False
         End Try
         If ConnClose = False Then
-            DSTFF(TVDebug, Runcode, "断开失败!", JS1)
+            运行记录用时(TVDebug, Runcode, "断开失败!", JS1)
             ' An empty Mss suppresses the message box, but the failure is still logged.
             If Mss <> "" Then FormMsgBox(D_Lang.LangStr(500), 213, Mss)
         End If
@@ -60,7 +60,7 @@ Module RW
                 FormMsgBox1(D_Lang.LangStr(500), 441, D_Lang.LangStr(541))
                 ng = True
             Else
-                If Uart3.CommPoerCfm(441) = False Then
+                If Uart3.CommPortCfm(441) = False Then
                     Dim tmpS = UCase(AF.SerialPort1.PortName)
                     FormMsgBox1(D_Lang.LangStr(500), 441, tmpS & " " & D_Lang.LangStr(529))
                     ng = True
@@ -91,7 +91,7 @@ Module RW
             P = 15 + j * 68
             bn1 = Dint(RR07, P + 32)
             If bn1 > 16 Then
-                DSTFF(Disp, True, "Read区域 第" & j + 1 & "列,列号出界=" & bn1)
+                运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,列号出界=" & bn1)
                 Errn = Errn + 1
                 ' Out-of-range and duplicate records are skipped and not counted in m.
                 GoTo LoopNext
@@ -101,13 +101,13 @@ Module RW
             If BB(bn1) = -1 Then
                 BB(bn1) = bn1
             Else
-                DSTFF(Disp, True, "Read区域 第" & j + 1 & "列,列号重复=" & bn1)
+                运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,列号重复=" & bn1)
                 Errn = Errn + 1
                 GoTo LoopNext
             End If
             bn = Dint(RR07, P + 34)
             If bn > 16 Then
-                DSTFF(Disp, True, "Read区域 第" & j + 1 & "列,成员数出界=" & bn)
+                运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,成员数出界=" & bn)
                 Errn = Errn + 1
                 ' Clamping to 16 keeps the member loop inside the 68-byte record, because the 16th
                 ' member sits at +66 and +67.
@@ -121,7 +121,7 @@ Module RW
                         ' Members must lie in 1 to 256. A bad member is reported, but the record
                         ' still counts.
                         If bn1 = 0 Or bn1 > 256 Then
-                            DSTFF(Disp, True, "Read区域 第" & j + 1 & "列,信道成员[" & i + 1 & "]列号出界=" & bn1)
+                            运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,信道成员[" & i + 1 & "]列号出界=" & bn1)
                             Errn = Errn + 1
                         End If
                     Next
@@ -140,7 +140,7 @@ LoopNext:
             For i = 1 To m
                 If BB(i) = -1 Then
                     Errn = Errn + 1
-                    DSTFF(Disp, True, "Read区域 第" & i & "列 =空列 无数据" & bn)
+                    运行记录用时(Disp, True, "Read区域 第" & i & "列 =空列 无数据" & bn)
                 End If
             Next
         End If
@@ -276,7 +276,7 @@ LoopNext:
             P = 16 + JJ + k * 40
             Name = Array_string(D, P, P + 40 - 1)
             cx = Dint(D, P + 38)
-            DSTFS(Disp, True, "E4 第" & k + 1 & "列,=" & Name)
+            运行记录(Disp, True, "E4 第" & k + 1 & "列,=" & Name)
             If cx = 65535 Or cx = 0 Then
                 Continue For
             End If
@@ -298,7 +298,7 @@ LoopNext:
                 i += 1
             End If
 
-            ALLcall = AF1_Setup基本信息.IDSSS(D, P + 32)
+            ALLcall = AF1_Setup基本信息.WWtoID(D, P + 32)
             ' 16777215 is the 24-bit all-ones value. More than one such record is noted as a
             ' repeat.
             If ALLcall = 16777215 Then
@@ -312,7 +312,7 @@ LoopNext:
                 ' 16777215, returns False and stops the scan.
                 If ALLcall = 0 Or ALLcall > 16776415 Then
                     Runng = " 第" & (k + 1) & "列 ID =0:"
-                    DSTFS(Disp, True, Runng)
+                    运行记录(Disp, True, Runng)
                     DtoE4_check = False
                     Exit For
                 End If
@@ -342,13 +342,13 @@ LoopNext:
                     allCall = (allCall + 1)
                     If allCall > 1 Then
                         Runng = "全呼笔数重复:第" & SSS & "列 "
-                        DSTFS(Disp, True, Runng)
+                        运行记录(Disp, True, Runng)
                         DtoE4 = False
                         Exit Function
                     End If
                 Case Else
                     Runng = "类型异常:第" & SSS & "列 类型=" & IDX
-                    DSTFS(Disp, True, Runng)
+                    运行记录(Disp, True, Runng)
                     Return False
             End Select
 
@@ -358,12 +358,12 @@ LoopNext:
             E4Namebuf(SSS) = DDtoUniName(D, P, WorkAliasLength)  '数据存储
             E4z(SSS) = 1
 
-            d2 = AF1_Setup基本信息.IDSSS(D, P + 32)
+            d2 = AF1_Setup基本信息.WWtoID(D, P + 32)
             E4ID(SSS) = d2
 
             If d2 = 0 Then
                 Runng = "ID =0: 第" & SSS & "列 "
-                DSTFS(Disp, True, "E4 第" & j + 1 & "列,ID出界=" & SSS)
+                运行记录(Disp, True, "E4 第" & j + 1 & "列,ID出界=" & SSS)
                 DtoE4 = False
                 Exit Function
             End If
@@ -404,7 +404,7 @@ LoopNext:
                 ' +64.
                 If nn > 16 Then
                     Runng = "第" & SSS & "列成员数" & nn & ">16"
-                    DSTFF(Disp, True, Runng)
+                    运行记录用时(Disp, True, Runng)
                     DtoE5 = False
                     Exit Function
                 End If
@@ -417,7 +417,7 @@ LoopNext:
                         IDX = Dint(D, P + 32 + i * 2) 'INDX=信道号
                         ' A member above 256 fails the whole table, while 0 is accepted here.
                         If IDX > 256 Then
-                            DSTFF(Disp, True, "DtoE5 第" & (j + 1) & "列,成员的信道列号出界=" & IDX)
+                            运行记录用时(Disp, True, "DtoE5 第" & (j + 1) & "列,成员的信道列号出界=" & IDX)
                             mm = mm + 1
                             DtoE5 = False
                             Exit Function
@@ -444,7 +444,7 @@ LoopNext:
         End Try
 
         If mm > 0 Then
-            DSTFF(Disp, True, "DtoE5 数据异常" & mm & "笔")
+            运行记录用时(Disp, True, "DtoE5 数据异常" & mm & "笔")
             DtoE5 = False
         Else
             DtoE5 = True
@@ -506,7 +506,7 @@ LoopNext:
         ' with JJ.
         If (kl <> 66 And kl <> 67) Then D(140) = 66
         If mm > 0 Then
-            DSTFF(Disp, True, "DtoE7加密 数据异常" & mm & "笔")
+            运行记录用时(Disp, True, "DtoE7加密 数据异常" & mm & "笔")
             DtoE7 = False
         Else
             DtoE7 = True
@@ -525,7 +525,7 @@ LoopNext:
             If SSS = -1 Then n = n + 1
             If SSS = 255 Or SSS = 0 Then Continue For
             If SSS > 16 Then
-                DSTFF(Disp, True, "DtoEM数字告警 [" & j + 1 & "]列号出界 " & SSS)
+                运行记录用时(Disp, True, "DtoEM数字告警 [" & j + 1 & "]列号出界 " & SSS)
                 n = n + 1
                 Continue For
             End If
@@ -534,7 +534,7 @@ LoopNext:
             Try
                 EMNamebuf(SSS) = DDtoUniName(D, P + 0, WorkAliasLength) '数组存储
             Catch ex As Exception
-                DSTFF(Disp, True, "DtoEM数字告警 别名转入失败 ")
+                运行记录用时(Disp, True, "DtoEM数字告警 别名转入失败 ")
                 n = n + 1
             End Try
 
@@ -556,12 +556,12 @@ LoopNext:
         ' At least one alarm must load with EMP(0) at 1 or more; otherwise the table counts as
         ' faulty.
         If EMnum = 0 Or EMP(0) < 1 Then
-            DSTFF(Disp, True, "DtoEM数字告警 数据异常 无笔数 ")
+            运行记录用时(Disp, True, "DtoEM数字告警 数据异常 无笔数 ")
             n = n + 1
         End If
 
         If n > 0 Then
-            DSTFF(Disp, True, "DtoEM数字告警 数据异常" & n & "笔")
+            运行记录用时(Disp, True, "DtoEM数字告警 数据异常" & n & "笔")
             DtoEM = False
         Else
             DtoEM = True
@@ -592,7 +592,7 @@ LoopNext:
 LoopNext:
         Next
         If Errn > 0 Then
-            DSTFF(Disp, True, "DtoEM数字告警 数据异常" & Errn & "笔")
+            运行记录用时(Disp, True, "DtoEM数字告警 数据异常" & Errn & "笔")
             DtoML = False
         Else
             DtoML = True
@@ -602,7 +602,7 @@ LoopNext:
     Public Function DtoCH(ByVal D As Byte(), ByVal JJ As Integer, ByVal LNP As Integer, ByVal wn As Integer, ByVal Disp As Boolean) As Boolean 'D(信道浏览)转数组
         '[信道]为 72 字节
         Dim DS As Object
-        Dim i, CHANNELNO, CHANNELNO1, ERR1, j As Integer
+        Dim i, CHANNELNO, CHtype, ERR1, j As Integer
         Dim aID1(257), aID2(257), AXID(256) As Integer
 
         ' Every table is reset first, so slots of records absent this time do not keep old values.
@@ -619,12 +619,12 @@ LoopNext:
         For j = 0 To 255  '逻辑信道ID号  T10=0X5C01
             P = JJ + j * 72
             DS = Array_string(SC.RR08, P, P + 72 - 1)
-            CHANNELNO1 = D(P + 32)
+            CHtype = D(P + 32)
             If wn = 2 Then CHANNELNO = Dint(D, P + LNP)
             If CHANNELNO = 65535 Or CHANNELNO = 0 Then Continue For
             ' Types above 1 are logged and skipped without failing the whole read.
-            If CHANNELNO1 > 1 Then
-                DSTFS(TVDebug, True, "信道类型出界: 第" & j + 1 & "列 " & DS)
+            If CHtype > 1 Then
+                运行记录(TVDebug, True, "信道类型出界: 第" & j + 1 & "列 " & DS)
                 Continue For
             End If
             ' Raw bytes are filed by the stored channel number, while CHname, CHz and AXID are
@@ -636,7 +636,7 @@ LoopNext:
             CHname(j + 1) = DDtoUniName(D, P, WorkAliasLength)  '数据存储
             CHz(j + 1) = 1
             AXID(j + 1) = Dint(D, P + 66)
-            Select Case CHANNELNO1
+            Select Case CHtype
                 Case 0
                     ' These overrides change only the CH copy, so the buffer D keeps the bytes as
                     ' read.
@@ -657,7 +657,7 @@ LoopNext:
                         aID2(AXID(j + 1)) = j + 1
                     Else
                         ERR1 = ERR1 + 1
-                        DSTFS(TVDebug, True, "信道重复: 第" & j + 1 & "列 " & DS)
+                        运行记录(TVDebug, True, "信道重复: 第" & j + 1 & "列 " & DS)
                         Return False
                     End If
                 Case 1
@@ -668,7 +668,7 @@ LoopNext:
                         aID1(AXID(j + 1)) = j + 1
                     Else
                         ERR1 = ERR1 + 1
-                        DSTFS(TVDebug, True, "信道重复: 第" & j + 1 & "列 " & DS)
+                        运行记录(TVDebug, True, "信道重复: 第" & j + 1 & "列 " & DS)
                         Return False
                     End If
 

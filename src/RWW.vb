@@ -164,7 +164,7 @@ Module RWW0
 			Return True
 		Catch ex As Exception
 			' II names the failing key entry. The records before it are already written.
-			DSTFS(TVDebug, True, "WW02 E7 Line [" & II & "] Fail. " & ex.Message, 0)
+			运行记录(TVDebug, True, "WW02 E7 Line [" & II & "] Fail. " & ex.Message, 0)
 			Return False
 		End Try
 	End Function
@@ -184,7 +184,7 @@ Module RWW0
 				IntToD(WW04, P + 38, N + 1)
 				If WorkSort Then WW04(P + 37) = N + 1
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WW04 FAIL [" & N & "] " &
+				运行记录(TVDebug, True, "回存WW04 FAIL [" & N & "] " &
 					  ex.Message, 0)
 				Return False
 			End Try
@@ -211,7 +211,7 @@ Module RWW0
 				WW04(P + 65) = ID1 + 1
 				If WorkSort Then WW04(P + 71) = ID1 + 1
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WW05 FAIL [" & ID1 & "] " &
+				运行记录(TVDebug, True, "回存WW05 FAIL [" & ID1 & "] " &
 					  ex.Message, 0)
 				Return False
 			End Try
@@ -238,7 +238,7 @@ Module RWW0
 				WW05(P + 45) = N + 1
 				If WorkSort Then WW05(P + 47) = N + 1
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WW05 FAIL [" & N & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存WW05 FAIL [" & N & "]" & ex.Message, 0)
 				Return False
 			End Try
 		Next
@@ -247,31 +247,31 @@ Module RWW0
 	'************************************************************   扫描设置表 (M级)
 	Public Function 回存WW06_扫描() As Boolean
 		WWclear(WW06, 32, 16, 90)
-		Dim N, M As Integer, E117P_Value As Object, MC As Object, MM As Object
+		Dim N, M As Integer, E1P_Value As Object, MC As Object, MM As Object
 		For N = 0 To E1num - 1
 			Try
-				E117P_Value = E1P(N)
+				E1P_Value = E1P(N)
 				P = 16 + N * 90
 				For M = 32 To 44
-					WW06(P + M) = Scan(E117P_Value, M)
+					WW06(P + M) = Scan(E1P_Value, M)
 				Next
 				' This fill must come before the sort byte at 53 is written.
 				For M = 45 To 53
 					WW06(P + M) = 255
 				Next
 
-				别名回存WW(WW06, P + 0, E1Namebuf(E117P_Value))
+				别名回存WW(WW06, P + 0, E1Namebuf(E1P_Value))
 				If WorkSort Then WW06(P + 53) = N + 1
 				IntToD(WW06, P + 54, N + 1)
-				MC = E1Mn(E117P_Value)
+				MC = E1Mn(E1P_Value)
 				IntToD(WW06, P + 56, MC)
 				' The first member slot is always 0. Members from index 1 go at 60, 62 and so on.
 				IntToD(WW06, P + 58, 0)
 				For MM = 1 To MC - 1
-					IntToD(WW06, P + 58 + MM * 2, E1M(E117P_Value, MM))
+					IntToD(WW06, P + 58 + MM * 2, E1M(E1P_Value, MM))
 				Next
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WW06 FAIL [" & N & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存WW06 FAIL [" & N & "]" & ex.Message, 0)
 				Return False
 			End Try
 		Next
@@ -297,7 +297,7 @@ Module RWW0
 					IntToD(WW07, P + 36 + M * 2, E0M(E0P_Value, M))
 				Next
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WW07 FAIL [" & N & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存WW07 FAIL [" & N & "]" & ex.Message, 0)
 				Return False
 			End Try
 		Next
@@ -310,7 +310,7 @@ Module RWW0
 		WWclear(WWML, 32, 16, 516)
 		' A count other than one is only logged, and every template is still packed.
 		If EMLnum <> 1 Then
-			DSTFF(TVDebug, True, " EMLnum=" & EMLnum, 0)
+			运行记录用时(TVDebug, True, " EMLnum=" & EMLnum, 0)
 		End If
 		Dim N As Integer, EMLP_Value As Object
 		Dim EMLNameBufN As Object
@@ -325,11 +325,11 @@ Module RWW0
 					Try
 						别名回存WWML(WWML, P + 4, EMLNameBufN)
 					Catch
-						DSTFF(TVDebug, True, "NG >EMLNamebuf=" & EMLNameBufN, 0)
+						运行记录用时(TVDebug, True, "NG >EMLNamebuf=" & EMLNameBufN, 0)
 					End Try
 				End If
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存WWML FAIL [" & N & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存WWML FAIL [" & N & "]" & ex.Message, 0)
 				Return False
 			End Try
 		Next
@@ -360,7 +360,7 @@ Module RWW0
 				' share a sequence number.
 				IntToDD(CH, CHi_N, 66, LL + 1)
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存W08_信道 整理序号 [" & LL & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存W08_信道 整理序号 [" & LL & "]" & ex.Message, 0)
 				Return False
 			End Try
 
@@ -371,7 +371,7 @@ Module RWW0
 				IntToDD(CH, CHi_N, 70, CHi_N)
 				IntToDD(CH, CHi_N, 66, LL + 1)
 			Catch ex As Exception
-				DSTFS(TVDebug, True, "回存W08_信道 整理序号 [" & LL & "]" & ex.Message, 0)
+				运行记录(TVDebug, True, "回存W08_信道 整理序号 [" & LL & "]" & ex.Message, 0)
 				Return False
 			End Try
 		Next LL

@@ -16,44 +16,44 @@ Module RWW2
 
             ' Ranges are inclusive byte offsets and follow one another with no gap (16..47,
             ' 48..53, 54..63), up to 271.
-            SSww1(SC.WW01, "010001 ", 16, 47, L, Disp)
-            SSww1(SC.WW01, "010002 ", 48, 53, L, Disp)
-            SSww1(SC.WW01, "010003 ", 54, 63, L, Disp)
-            SSww1(SC.WW01, "010004 ", 64, 95, L, Disp)
-            SSww1(SC.WW01, "010005 ", 96, 127, L, Disp)
-            SSww1(SC.WW01, "010006 ", 128, 159, L, Disp)
-            SSww1(SC.WW01, "010007 ", 160, 191, L, Disp)
-            SSww1(SC.WW01, "010008 ", 192, 223, L, Disp)
-            SSww1(SC.WW01, "010009 ", 224, 255, L, Disp)
-            SSww1(SC.WW01, "01000A ", 256, 271, L, Disp)
+            ADDLine(SC.WW01, "010001 ", 16, 47, L, Disp)
+            ADDLine(SC.WW01, "010002 ", 48, 53, L, Disp)
+            ADDLine(SC.WW01, "010003 ", 54, 63, L, Disp)
+            ADDLine(SC.WW01, "010004 ", 64, 95, L, Disp)
+            ADDLine(SC.WW01, "010005 ", 96, 127, L, Disp)
+            ADDLine(SC.WW01, "010006 ", 128, 159, L, Disp)
+            ADDLine(SC.WW01, "010007 ", 160, 191, L, Disp)
+            ADDLine(SC.WW01, "010008 ", 192, 223, L, Disp)
+            ADDLine(SC.WW01, "010009 ", 224, 255, L, Disp)
+            ADDLine(SC.WW01, "01000A ", 256, 271, L, Disp)
             ADDEmptyLine(L, Disp)
 
         Catch ex As Exception
-            DSTFS(TVDebug, True, "010000 NG " & ex.Message, 0)
+            运行记录(TVDebug, True, "010000 NG " & ex.Message, 0)
             If Must Then
                 Return False
             End If
         End Try
         Try
-            SSww1(SC.WW02, "020000 ", 16, 23, L, Disp)
-            SSww1(SC.WW02, "020100 ", 24, 43, L, Disp)
-            SSww1(SC.WW02, "02CODE ", 44, 75, L, Disp)
-            SSww1(SC.WW02, "020200 ", 76, 83, L, Disp)
-            SSww1(SC.WW02, "020300 ", 84, 93, L, Disp)
-            SSww1(SC.WW02, "020301 ", 94, 99, L, Disp)
-            SSww1(SC.WW02, "020400 ", 100, 103, L, Disp)
-            SSww1(SC.WW02, "02 KEY ", 104, 139, L, Disp)
+            ADDLine(SC.WW02, "020000 ", 16, 23, L, Disp)
+            ADDLine(SC.WW02, "020100 ", 24, 43, L, Disp)
+            ADDLine(SC.WW02, "02CODE ", 44, 75, L, Disp)
+            ADDLine(SC.WW02, "020200 ", 76, 83, L, Disp)
+            ADDLine(SC.WW02, "020300 ", 84, 93, L, Disp)
+            ADDLine(SC.WW02, "020301 ", 94, 99, L, Disp)
+            ADDLine(SC.WW02, "020400 ", 100, 103, L, Disp)
+            ADDLine(SC.WW02, "02 KEY ", 104, 139, L, Disp)
 
             ADDEmptyLine(L, Disp)
         Catch ex As Exception
-            DSTFS(TVDebug, True, "020000 NG " & ex.Message, 0)
+            运行记录(TVDebug, True, "020000 NG " & ex.Message, 0)
             If Must Then
                 Return False
             End If
         End Try
         ' This line is outside any Try, so an exception here leaves the function instead of
         ' returning False.
-        SSww1(SC.WW02, "020700 ", 140, 143, L, Disp)
+        ADDLine(SC.WW02, "020700 ", 140, 143, L, Disp)
 
         'INDEX
         Try
@@ -66,11 +66,11 @@ Module RWW2
         If Must And (Not Runcode) Then Return False
         ADDEmptyLine(L, Disp)
         Try
-            SSww1(SC.WW03, "030000 ", 16, 49, L, Disp)
+            ADDLine(SC.WW03, "030000 ", 16, 49, L, Disp)
             newbuf = Array_string(SC.WW03, 16, 47)
             ADDEmptyLine(L, Disp)
         Catch ex As Exception
-            DSTFS(TVDebug, True, "030000 NG  " & ex.Message, 0)
+            运行记录(TVDebug, True, "030000 NG  " & ex.Message, 0)
             If Must Then
                 Return False
             End If
@@ -103,7 +103,7 @@ Module RWW2
         Try
             ' Success does not set Runcode, so the check below sees the EM list result from the
             ' step above.
-            SSww1(SC.WW05, "050000 ", 784, 787, L, Disp)
+            ADDLine(SC.WW05, "050000 ", 784, 787, L, Disp)
         Catch ex As Exception
             Runcode = False
         End Try
@@ -142,9 +142,9 @@ Module RWW2
         'WW0A
         Try
             ' As with 050000, success leaves Runcode holding the E1 list result.
-            SSww1(SC.WW0A, "0A0000 ", 16, 48, L, Disp)
+            ADDLine(SC.WW0A, "0A0000 ", 16, 48, L, Disp)
         Catch ex As Exception
-            DSTFF(TVDebug, Runcode, "WW0A 存档异常", 0)
+            运行记录用时(TVDebug, Runcode, "WW0A 存档异常", 0)
             Runcode = False
         End Try
 
@@ -155,16 +155,16 @@ Module RWW2
         Try
             ' The KL result is never checked. A failure only logs, and the ML step below
             ' overwrites Runcode.
-            SSww1(SC.WWKL, "KL0001 ", 16, 19, L, Disp)
-            SSww1(SC.WWKL, "KL0002 ", 20, 23, L, Disp)
-            SSww1(SC.WWKL, "KL0003 ", 24, 27, L, Disp)
-            SSww1(SC.WWKL, "KL0004 ", 28, 31, L, Disp)
-            SSww1(SC.WWKL, "KL0005 ", 32, 35, L, Disp)
-            SSww1(SC.WWKL, "KL0006 ", 36, 39, L, Disp)
+            ADDLine(SC.WWKL, "KL0001 ", 16, 19, L, Disp)
+            ADDLine(SC.WWKL, "KL0002 ", 20, 23, L, Disp)
+            ADDLine(SC.WWKL, "KL0003 ", 24, 27, L, Disp)
+            ADDLine(SC.WWKL, "KL0004 ", 28, 31, L, Disp)
+            ADDLine(SC.WWKL, "KL0005 ", 32, 35, L, Disp)
+            ADDLine(SC.WWKL, "KL0006 ", 36, 39, L, Disp)
 
         Catch ex As Exception
             Runcode = False
-            DSTFF(TVDebug, Runcode, "一键通 KL 存档异常", 0)
+            运行记录用时(TVDebug, Runcode, "一键通 KL 存档异常", 0)
         End Try
         ADDEmptyLine(L, Disp)
 
@@ -183,14 +183,14 @@ Module RWW2
     End Function
 
 
-    Public Function SSww列表E71(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表E71(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E7num - 1
                 s = "02E7" & HEXss(CByte(i + 1)) & " "
                 ' Records are 68 bytes starting after byte 143. Record 3 (i=2) spans 280..347.
                 P = 144 + i * 68
-                SSww1(SC.WW02, s, P, P + 68 - 1, zzz, Disp)
+                ADDLine(SC.WW02, s, P, P + 68 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -199,7 +199,7 @@ Module RWW2
     End Function
 
     '【E4】菜单项 10x40 =400 720 1120
-    Public Function SSww列表E41(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表E41(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E4num - 1
@@ -207,7 +207,7 @@ Module RWW2
                 ' holds at most 255 labels.
                 s = "04E4" & HEXss(CByte(i + 1)) & " "
                 P = 16 + i * 40
-                SSww1(SC.WW04, s, P, P + 40 - 1, zzz, Disp)
+                ADDLine(SC.WW04, s, P, P + 40 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -216,7 +216,7 @@ Module RWW2
     End Function
 
     '【E5】TOKEN 12x72
-    Public Function SSww列表E51(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表E51(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E5num - 1
@@ -224,7 +224,7 @@ Module RWW2
                 ' Tokens share WW04 with the E4 items but start at 8016. Token 2 (i=1) spans
                 ' 8088..8159.
                 P = 8016 + i * 72
-                SSww1(SC.WW04, s, P, P + 72 - 1, zzz, Disp)
+                ADDLine(SC.WW04, s, P, P + 72 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -233,13 +233,13 @@ Module RWW2
     End Function
 
     '【EM】工控LOGO
-    Public Function SSww列表EM1(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表EM1(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To EMnum - 1
                 s = "05EM" & HEXss(CByte(i + 1)) & " "
                 P = 16 + i * 48
-                SSww1(SC.WW05, s, P, P + 48 - 1, zzz, Disp)
+                ADDLine(SC.WW05, s, P, P + 48 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -248,7 +248,7 @@ Module RWW2
     End Function
 
     '【CH】名称0070H)
-    Public Function SSww列表CH1(ByRef ZZZ As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表CH1(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As Object
         Dim SP, SPK, N As Integer
         For i = 0 To 255
@@ -260,9 +260,9 @@ Module RWW2
             ' A record whose word at offset 66 is 0 or FFFF counts as empty and is not written.
             If N = &HFFFF Or N = &H0 Then Continue For
             Try
-                SSww1(SC.WW08, s, SP, SPK, ZZZ, Disp)
+                ADDLine(SC.WW08, s, SP, SPK, L, Disp)
             Catch ex As Exception
-                DSTFS(TVDebug, True, CStr(s & " NG " & ex.Message), 0)
+                运行记录(TVDebug, True, CStr(s & " NG " & ex.Message), 0)
                 Return False
             End Try
         Next i
@@ -270,13 +270,13 @@ Module RWW2
     End Function
 
     '【E0】菜单名 10个 10x68 =400H 2B C J1939   
-    Public Function SSww列表E01(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表E01(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E0num - 1
                 s = "07E0" & HEXss(CByte(i + 1)) & " "
                 P = 16 + i * 68
-                SSww1(SC.WW07, s, P, P + 68 - 1, zzz, Disp)
+                ADDLine(SC.WW07, s, P, P + 68 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -285,13 +285,13 @@ Module RWW2
     End Function
 
     '【E1】菜单名 有限长度，少于32个
-    Public Function SSww列表E11(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表E11(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E1num - 1
                 s = "06E1" & HEXss(CByte(i + 1)) & " "
                 P = 16 + i * 90
-                SSww1(SC.WW06, s, P, P + 90 - 1, zzz, Disp)
+                ADDLine(SC.WW06, s, P, P + 90 - 1, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -300,7 +300,7 @@ Module RWW2
     End Function
 
     '【ML】工控LOGO XXXX 所有  废弃
-    Public Function SSww列表ML1(ByRef zzz As Integer, Disp As Boolean) As Boolean
+    Public Function SSww列表ML1(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Dim Z As Integer
         Try
@@ -314,7 +314,7 @@ Module RWW2
                 ' The word at P+2 counts 16-bit words after a 4-byte header. With P=16 and a count
                 ' of 10, the range is 16..39.
                 Z = Z * 2 + P + 3
-                SSww1(SC.WWML, s, P, Z, zzz, Disp)
+                ADDLine(SC.WWML, s, P, Z, L, Disp)
             Next i
         Catch ex As Exception
             Return False
@@ -323,7 +323,7 @@ Module RWW2
     End Function
 End Module
 
-Module RRRR
+Module WWtoE0E1
 
     '【E0】菜单名 10个 10x68 =400H 2B C J1939   
     Public Function ROLDtoE0(ByVal D() As Byte, JJ As Integer, LNP As Integer, wn As Integer) As Boolean

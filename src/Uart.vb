@@ -216,7 +216,7 @@ ErrorHandler:
 
             Next
 
-            DSTFF(TVDebug, True, "端口数=" & temp, 0)
+            运行记录用时(TVDebug, True, "端口数=" & temp, 0)
             ' ComListn now counts the parseable ports, which can be fewer than GetPortNames
             ' reported.
             ComListn = temp
@@ -239,7 +239,7 @@ ErrorHandler:
                 Com可用清单(temp) = "COM" & j.ToString
             End If
         Next
-        DSTFF(TVDebug, True, "可用端口 =" & tt, 0)
+        运行记录用时(TVDebug, True, "可用端口 =" & tt, 0)
 
         Com可用清单n = temp
     End Sub
@@ -251,11 +251,11 @@ ErrorHandler:
             Try
                 If .IsOpen Then .Close()
                 ' Logged when asked by the caller or when debugging is on.
-                If Disp Or TVDebug Then DSTFF(TVDebug, True, .PortName & " close", Tnow9)
+                If Disp Or TVDebug Then 运行记录用时(TVDebug, True, .PortName & " close", Tnow9)
                 Return True
 
             Catch ex As Exception
-                DSTFF(TVDebug, True, .PortName & " close fail!", Tnow9)
+                运行记录用时(TVDebug, True, .PortName & " close fail!", Tnow9)
                 Return False
             End Try
         End With
@@ -266,11 +266,11 @@ ErrorHandler:
                 If .IsOpen Then .Close()
                 .PortName = S
                 .Open()
-                DSTFF(TVDebug, True, .PortName & " Open")
+                运行记录用时(TVDebug, True, .PortName & " Open")
                 Return True
 
             Catch ex As Exception
-                DSTFF(TVDebug, True, .PortName & " close fail!")
+                运行记录用时(TVDebug, True, .PortName & " close fail!")
                 Return False
             End Try
         End With
@@ -282,11 +282,11 @@ ErrorHandler:
                 .PortName = S
                 .Open()
 
-                DSTFF(TVDebug, BL, S & " Open")
+                运行记录用时(TVDebug, BL, S & " Open")
                 Return True
 
             Catch ex As Exception
-                DSTFF(TVDebug, BL, S & " Open fail!")
+                运行记录用时(TVDebug, BL, S & " Open fail!")
                 Return False
             End Try
         End With
@@ -303,10 +303,10 @@ ErrorHandler:
                     .PortName = S
                 End If
                 .Open()
-                DSTFF(TVDebug, BL, S & " Open")
+                运行记录用时(TVDebug, BL, S & " Open")
                 Return True
             Catch ex As Exception
-                DSTFF(TVDebug, BL, S & " Open fail!")
+                运行记录用时(TVDebug, BL, S & " Open fail!")
                 Return False
             End Try
         End With

@@ -4,8 +4,8 @@ Module Uart3
     ''' True when Windows reports at least one port name; ports are not probed here. With none, the
     ''' lists show "None".
     ''' </summary>
-    Public Function CommPoerCfm(ByVal MP As Integer) As Boolean
-        GetCommNumnber()
+    Public Function CommPortCfm(ByVal MP As Integer) As Boolean
+        GetCommNumber()
         If ComListn > 0 Then Return True : Exit Function
         If ComListn = 0 Then CommNone() : Return False : Exit Function
         Return False
@@ -37,7 +37,7 @@ Module Uart3
 
     End Sub
 
-    Public Sub GetCommNumnber()
+    Public Sub GetCommNumber()
         ComListn = 0
         Dim tt() As Object
         Try
@@ -79,7 +79,7 @@ Module Uart3
             ' With no port names, ComListCheck is never reached, so ComportINI and PortName stay
             ' as they were.
             If ComListn = 0 Then
-                If TVDebug Then DSTFF(TVDebug, True, "查无可用端口!", 0)
+                If TVDebug Then 运行记录用时(TVDebug, True, "查无可用端口!", 0)
 
                 Try
                     AFcom.LTcom.Items.Clear()
@@ -138,7 +138,7 @@ Module Uart3
 
                 Next
 
-                DSTFF(TVDebug, True, "端口数=" & temp, 0)
+                运行记录用时(TVDebug, True, "端口数=" & temp, 0)
                 ComListn = temp
 
             End With
@@ -150,7 +150,7 @@ Module Uart3
         ' Names that do not parse to 1..ComMax-1 can leave ComListn at 0. The lists are then left
         ' untouched.
         If ComListn = 0 Then
-            If TVDebug Then DSTFF(TVDebug, True, "查无可用端口!" & temp, 0)
+            If TVDebug Then 运行记录用时(TVDebug, True, "查无可用端口!" & temp, 0)
             Com可用清单n = 0
             Exit Sub
         End If
@@ -168,7 +168,7 @@ Module Uart3
                 Com可用清单(temp) = "COM" & j.ToString
             End If
         Next
-        DSTFF(TVDebug, True, "可用端口 =" & tt, 0)
+        运行记录用时(TVDebug, True, "可用端口 =" & tt, 0)
 
         Com可用清单n = temp
         ' Runs only after at least one port number was parsed and probed.
@@ -264,7 +264,7 @@ Module Uart3
                 .SelectedIndex = L
             End With
         Catch ex As Exception
-            DSTFF(TVDebug, True, "端口建表异常!", 0)
+            运行记录用时(TVDebug, True, "端口建表异常!", 0)
         End Try
         Forminit = False
 
@@ -300,7 +300,7 @@ Module Uart3
                 .SelectedIndex = L
             End With
         Catch ex As Exception
-            DSTFF(TVDebug, True, "端口建表异常!", 0)
+            运行记录用时(TVDebug, True, "端口建表异常!", 0)
         End Try
         Forminit = False
     End Sub
@@ -308,7 +308,7 @@ Module Uart3
     ''' <summary>
     ''' Stops at the first list that rejects L. The later lists keep their old selection.
     ''' </summary>
-    Public Sub ComList_Indec(ByVal L As Integer)
+    Public Sub ComList_Index(ByVal L As Integer)
         Forminit = True
         Try
 

@@ -47,7 +47,7 @@ Module ZZ_name
                 End If
             Next
         Catch ex As Exception
-            DSTFF(Csetting.TVDebug, Runcode, mess + "长度检查失败!" & L0 & "," & NS, Tnow9)
+            运行记录用时(Csetting.TVDebug, Runcode, mess + "长度检查失败!" & L0 & "," & NS, Tnow9)
         End Try
     End Function
 
@@ -63,7 +63,7 @@ Module ZZ_name
             L = DD.Length : If Not L > MaxL Then Return (False)
         Catch ex As Exception
         End Try
-        DSTFF(Csetting.TVDebug, Runcode, Mess & "长度检查失败!" & L & "," & NS, Tnow9)
+        运行记录用时(Csetting.TVDebug, Runcode, Mess & "长度检查失败!" & L & "," & NS, Tnow9)
         Return (True)
     End Function
 
@@ -170,7 +170,7 @@ Module ZZ_name
                 Next
             End If
         Catch ex As Exception
-            DSTFF(TVDebug, False, "STRtoWWX " & NS & " " & ex.Message, 0)
+            运行记录用时(TVDebug, False, "STRtoWWX " & NS & " " & ex.Message, 0)
         End Try
     End Sub
     Public Sub STRtoWW(WW() As Byte, P As Integer, NS As String, L As Integer)
@@ -185,7 +185,7 @@ Module ZZ_name
                 Next
             End If
         Catch ex As Exception
-            DSTFF(TVDebug, False, "STRtoWW " & NS & " " & ex.Message, 0)
+            运行记录用时(TVDebug, False, "STRtoWW " & NS & " " & ex.Message, 0)
         End Try
     End Sub
 
@@ -283,7 +283,7 @@ Module ZZ_name
     ''' <summary>
     ''' 产生新名称,TS=需要附加的字符前头
     ''' </summary>
-    Public Function NewName_CheckCH(NameMax As Integer, Namebuf() As String, TS As String, ZZZ() As Integer) As String
+    Public Function NewName_CheckCH(NameMax As Integer, Namebuf() As String, TS As String, EZ() As Integer) As String
         Dim k1 As Integer, FF As Boolean
         ' Str puts a leading space before non-negative numbers, hence Trim. This value is kept
         ' only when NameMax is below 1.
@@ -291,10 +291,10 @@ Module ZZ_name
         For k1 = 1 To NameMax
             NewName_CheckCH = TS & Trim(Str(k1))
             FF = True
-            For k5 = 1 To Math.Min(255, UBound(ZZZ))
-                ' Only Namebuf entries 1 to 255 whose ZZZ flag is 1 count as taken; index 0 is
+            For k5 = 1 To Math.Min(255, UBound(EZ))
+                ' Only Namebuf entries 1 to 255 whose EZ flag is 1 count as taken; index 0 is
                 ' never checked.
-                If ZZZ(k5) = 1 Then If Namebuf(k5) = NewName_CheckCH Then FF = False : Exit For
+                If EZ(k5) = 1 Then If Namebuf(k5) = NewName_CheckCH Then FF = False : Exit For
             Next
             If FF Then Exit For
         Next

@@ -141,7 +141,7 @@ Public Class ListTests
                Assert.Equal(1, WWKL(19)) : Assert.Equal(0, WWKL(23))
                SaveNewOpen()
                Assert.Equal(1, EMLnum) : Assert.Equal("Meet at 5", EMLNamebuf(EMLP(0)))
-               W.PageOpen(F, 190) : W.Close4ToolStripMenuItem.PerformClick()  '关闭后再打开, 表格重建
+               W.PageOpen(F, 190) : W.CloseToolStripMenuItem.PerformClick()  '关闭后再打开, 表格重建
                F = Global.Valredex.My.MyProject.Forms.AFML : W.PageOpen(F, 190)
                Assert.Equal("Meet at 5", F.DGV(1, 0).Value)
                CodeplugNew()

@@ -18,11 +18,11 @@ Public Class RadioTests
                    M.AF写频.CKID自动增1.Checked = True
                    M.AF写频.BNok.PerformClick()
                    Assert.Equal({LangStr(142) & " OK"}, Messages.ToArray())
-                   Assert.Equal(2, IDSSS(WW03, P3本机ID数字)) : Assert.Equal(2D, M.AFA.UP本机ID数字.Value)
+                   Assert.Equal(2, WWtoID(WW03, P3本机ID数字)) : Assert.Equal(2D, M.AFA.UP本机ID数字.Value)
                    CodeplugNew()
                    M.AF读频.BNok.PerformClick()
                    Assert.Equal("Delta", CHname(CHDI(0))) : Assert.Equal("VR-9", M.AF.TreeView1.Nodes(0).Text)
-                   Assert.Equal(1, IDSSS(WW03, P3本机ID数字))
+                   Assert.Equal(1, WWtoID(WW03, P3本机ID数字))
 
                    WW02(P2PwdEn) = 1 : STRtoD(WW02, P2RWPwd, "1234", 8, 255)
                    M.AF写频.CKID自动增1.Checked = False

@@ -25,7 +25,7 @@ Public Class SettingsTests
                SaveNewOpen()
                Assert.Equal("SN-42", Fs.AF1.TT序列号.Text)
                Fs.AF1.TT序列号.Text = "SN-43"
-               Begin().Close4ToolStripMenuItem.PerformClick() '页面关闭后保存
+               Begin().CloseToolStripMenuItem.PerformClick() '页面关闭后保存
                SaveNewOpen()
                Assert.Equal("SN-43", DDtoUniName(WW01, 224, 16))
                Begin().PageOpen(Fs.AF1, 11)

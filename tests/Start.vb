@@ -60,11 +60,11 @@ End Module
 ''' 对讲机替身 (stubs/Radio) 经 socat 接在工作目录的 COM3 上; RadioStop 后连接中断
 ''' </summary>
 Module Radio
-    Public P As Process
+    Public Socat As Process
     Public Sub RadioStart(Memory As String)
         Dim Repo As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
         Dim Link As String = System.IO.Path.Combine(Environment.CurrentDirectory, "COM3")
-        P = Process.Start("socat", "pty,raw,echo=0,link=" & Link & " EXEC:""mono " & Repo & "/stubs/Radio/bin/Release/net48/Radio.exe " & Memory & """")
+        Socat = Process.Start("socat", "pty,raw,echo=0,link=" & Link & " EXEC:""mono " & Repo & "/stubs/Radio/bin/Release/net48/Radio.exe " & Memory & """")
         For I As Integer = 1 To 50
             If System.IO.File.Exists(Link) Then Exit For
             Threading.Thread.Sleep(100)
@@ -72,7 +72,7 @@ Module Radio
         UI(Sub() Comname_set("COM3"))
     End Sub
     Public Sub RadioStop()
-        If P IsNot Nothing AndAlso Not P.HasExited Then P.Kill() : P.WaitForExit()
+        If Socat IsNot Nothing AndAlso Not Socat.HasExited Then Socat.Kill() : Socat.WaitForExit()
         Threading.Thread.Sleep(200)
     End Sub
 End Module
