@@ -32,12 +32,12 @@ Public Class AF1
             L(I).SetBounds(8, 40 + I * 14, 155, 24) : L(I + 1).SetBounds(168, 40 + I * 14, 320, 24)
         Next
         Label2.Visible = False : LLB机型名称.Visible = False : TT机型名称.ReadOnly = True : TT对讲机类型.ReadOnly = True : TT硬件.ReadOnly = True
-        TT序列号.Text = DDtoUniName(WW01, 224, 16) '页面关闭后重建的实例仍有序列号 (WW01回存写频日期 读此文本框)
+        TT序列号.Text = DDtoUniName(WW01, P1序列号, 16) '页面关闭后重建的实例仍有序列号 (WW01回存写频日期 读此文本框)
     End Sub
     '序列号: 输入即存入 WW01
     Private Sub TT序列号_TextChanged(sender As Object, e As EventArgs) Handles TT序列号.TextChanged
         If Forminit Then Exit Sub
         RadioAliasLengthCheck(TT序列号, LangStr(62), WorkAliasLength) : TT序列号.SelectionStart = Len(TT序列号.Text)
-        别名回存WW(WW01, 224, TT序列号.Text)
+        别名回存WW(WW01, P1序列号, TT序列号.Text)
     End Sub
 End Class

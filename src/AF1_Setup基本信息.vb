@@ -8,19 +8,19 @@ Module AF1_Setup基本信息
             .LLB机型名称.Text = Modelname
             .TT机型名称.Visible = True
             .CB对讲机型号.Visible = False
-            .TT序列号.Text = DDtoUniName(WW01, 224, 16)
-            .TT硬件.Text = DDtoUniName(WW01, 256, 32)
+            .TT序列号.Text = DDtoUniName(WW01, P1序列号, 16)
+            .TT硬件.Text = DDtoUniName(WW01, P1硬件, 32)
             .LLB机型名称.Text = Modelname
-            T = DDtoUniName(WW01, 192, 7)
+            T = DDtoUniName(WW01, P1固件, 7)
             ' If the current culture uses a decimal comma, the dots in the version become commas.
             If WorkComma = True Then T = Replace(T, ".", ",",, -1)
             .LLB固件版本.Text = T
             MCUDate = DateCheck(208, 10, MCUDateDF)
             .LLB固件日期.Text = MCUDate
-            T = MLtoUniName(WW01, 96, 8)
+            T = MLtoUniName(WW01, P1CPS软件版本, 8)
             ProgDate = DateCheck(106, 10, ProgDateDF)
             .LLB软件版本.Text = T & " " & ProgDate
-            T = Data_Chr(WW01, 64, 78)
+            T = Data_Chr(WW01, P1写频日期, 78)
             ' The 14 characters are cut into 4-2-2-2-2-2 groups and joined with "-", a space and
             ' ":".
             .LLB最后编程日期.Text = Mid(T, 1, 4) & "-" & Mid(T, 5, 2) & "-" & Mid(T, 7, 2) & " " &
@@ -91,7 +91,7 @@ Module AF1_Setup基本信息
             ' Delete is enabled only while more than one entry exists. Add is disabled at 30
             ' entries.
             If E7num > 1 Then .BNDel.Enabled = True Else .BNDel.Enabled = False
-            If E7num = 30 Then .BNAdd.Enabled = False Else .BNAdd.Enabled = True
+            If E7num = E7max Then .BNAdd.Enabled = False Else .BNAdd.Enabled = True
         End With
     End Sub
     Public Function Dstringmcu(d As Byte(), p1 As Integer, p2 As Integer) As Object

@@ -73,8 +73,8 @@ Public Class AF5
         If Forminit Or EMDGV < 0 Or EMnum < 2 Then Exit Sub
         Dim R As Integer = EMDGV
         列表移除(EMP, EMz, EMnum, R)
-        CHDvalueset(56, 1, R + 1, 0, 0, "")
-        CHAvalueset(52, 1, R + 1, 0, 0, "")
+        CHDvalueset(CHD警急报警系统, 1, R + 1, 0, 0, "")
+        CHAvalueset(CHAEMGSysIndex, 1, R + 1, 0, 0, "")
         AFEMsetup_init()
         AFEMsetup(R)
     End Sub

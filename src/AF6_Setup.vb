@@ -31,10 +31,10 @@ Module AF6_Setup
     ''' 第一个未用的信道位置 1..256 (数字与模拟共用), 无时为 0
     ''' </summary>
     Public Function CH空位() As Integer
-        Dim Used(256) As Boolean
+        Dim Used(CHmax) As Boolean
         For I As Integer = 0 To CHDn - 1 : Used(CHDI(I)) = True : Next
         For I As Integer = 0 To CHAn - 1 : Used(CHAI(I)) = True : Next
-        For Z As Integer = 1 To 256
+        For Z As Integer = 1 To CHmax
             If Not Used(Z) Then Return Z
         Next
         Return 0

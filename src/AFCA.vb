@@ -121,7 +121,7 @@ Public Class AFCA
         FreqToCH(CH, Z, 36, F) : FreqToCH(CH, Z, 40, F)
         Forminit = True
         UP接收频率.Value = F : UP发射频率.Value = F : UPDrxfreq.Value = F : UPDTxfreq.Value = F
-        CB接收频率.SelectedIndex = EUfreqFind(F) : CB发射频率.SelectedIndex = EUfreqFind(F) : DGV(2, DGV2RI).Value = F : DGV(3, DGV2RI).Value = F
+        CB接收频率.SelectedIndex = EUfreqFind(F) : CB发射频率.SelectedIndex = EUfreqFind(F) : DGV(JARXfreq, DGV2RI).Value = F : DGV(JATXfreq, DGV2RI).Value = F
         Forminit = False
     End Sub
     '别名回存: 长度, 重名, 表格与 CHname
@@ -152,13 +152,13 @@ Public Class AFCA
                 Dim R As Rectangle = DGV.GetCellDisplayRectangle(1, L, False)
                 TextBoxD.SetBounds(DGV.Left + R.X, DGV.Top + R.Y, R.Width, R.Height)
                 TextBoxD.Text = S : TextBoxD.Visible = True : TextBoxD.Focus()
-            Case 2 : DGVupShow(DGV, UPDrxfreq, 2, L, S)
-            Case 3 : DGVupShow(DGV, UPDTxfreq, 3, L, S)
-            Case 4 : DGVListboxSHow(DGV, LTpower, 4, L, S)
-            Case 5 : DGVListboxSHow6A(DGV, LTrxonly, 5, L, S, LTrxonly.Items.Count, DGV.Rows.Count)
-            Case 6 : DGVListboxSHow6(DGV, LTRxtone, 6, L, S, LTRxtone.Items.Count, DGV.Rows.Count)
-            Case 7 : DGVListboxSHow32(DGV, LTTxtone, 7, L, S, LTTxtone.Items.Count, DGV.Rows.Count)
-            Case 8 : DGVListboxSHow22(DGV, LTScan, 8, L, S, LTScan.Items.Count, DGV.Rows.Count)
+            Case JARXfreq : DGVupShow(DGV, UPDrxfreq, JARXfreq, L, S)
+            Case JATXfreq : DGVupShow(DGV, UPDTxfreq, JATXfreq, L, S)
+            Case JA功率 : DGVListboxSHow(DGV, LTpower, JA功率, L, S)
+            Case JArxonly : DGVListboxSHow6A(DGV, LTrxonly, JArxonly, L, S, LTrxonly.Items.Count, DGV.Rows.Count)
+            Case JRXtone : DGVListboxSHow6(DGV, LTRxtone, JRXtone, L, S, LTRxtone.Items.Count, DGV.Rows.Count)
+            Case JTXtone : DGVListboxSHow32(DGV, LTTxtone, JTXtone, L, S, LTTxtone.Items.Count, DGV.Rows.Count)
+            Case JAscan : DGVListboxSHow22(DGV, LTScan, JAscan, L, S, LTScan.Items.Count, DGV.Rows.Count)
         End Select
     End Sub
     Private Sub AFCA_Click(sender As Object, e As EventArgs) Handles Me.Click
@@ -212,7 +212,7 @@ Public Class AFCA
     End Sub
     Private Sub CK只接收_CheckedChanged(sender As Object, e As EventArgs) Handles CK只接收.CheckedChanged
         If Forminit Then Exit Sub
-        A位存(33, &H40, CK只接收.Checked) : DGV(5, DGV2RI).Value = LangStr(IIf(CK只接收.Checked, 513, 514))
+        A位存(33, &H40, CK只接收.Checked) : DGV(JArxonly, DGV2RI).Value = LangStr(IIf(CK只接收.Checked, 513, 514))
         RXONLY_SET(Not CK只接收.Checked)
     End Sub
     Private Sub LTrxonly_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LTrxonly.SelectedIndexChanged
@@ -241,7 +241,7 @@ Public Class AFCA
     End Sub
     Private Sub CB功率级别A_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB功率级别A.SelectedIndexChanged, LTpower.SelectedIndexChanged
         If Forminit Then Exit Sub
-        A值存(33, 3, 2) : DGV(4, DGV2RI).Value = LangStr(245) : DGV2控件Hide(False)
+        A值存(33, 3, 2) : DGV(JA功率, DGV2RI).Value = LangStr(245) : DGV2控件Hide(False)
     End Sub
     Private Sub CB接收静噪模式_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB接收静噪模式.SelectedIndexChanged
         If Forminit Then Exit Sub
@@ -270,12 +270,12 @@ Public Class AFCA
     End Sub
     Private Sub CB亚音解码_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB亚音解码.SelectedIndexChanged
         If Forminit Then Exit Sub
-        ToneToCH(Z, 58, CB亚音解码.SelectedIndex) : DGV(6, DGV2RI).Value = CB亚音解码.SelectedItem
+        ToneToCH(Z, 58, CB亚音解码.SelectedIndex) : DGV(JRXtone, DGV2RI).Value = CB亚音解码.SelectedItem
         If Ck亚音同步.Checked Then CB亚音编码.SelectedIndex = CB亚音解码.SelectedIndex
     End Sub
     Private Sub CB亚音编码_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB亚音编码.SelectedIndexChanged
         If Forminit Then Exit Sub
-        ToneToCH(Z, 60, CB亚音编码.SelectedIndex) : DGV(7, DGV2RI).Value = CB亚音编码.SelectedItem
+        ToneToCH(Z, 60, CB亚音编码.SelectedIndex) : DGV(JTXtone, DGV2RI).Value = CB亚音编码.SelectedItem
     End Sub
     Private Sub Ck亚音同步_CheckedChanged(sender As Object, e As EventArgs) Handles Ck亚音同步.CheckedChanged
         If Forminit Then Exit Sub
@@ -311,7 +311,7 @@ Public Class AFCA
         Next
         CH(N, 32) = 1 : CH(N, 33) = 2
         FreqToCH(CH, N, 36, EUFREQ(0)) : FreqToCH(CH, N, 40, EUFREQ(0))
-        CHname(N) = NewName_CheckCH(256, CHname, CHATitle, CHz) : CHz(N) = 1
+        CHname(N) = NewName_CheckCH(CHmax, CHname, CHATitle, CHz) : CHz(N) = 1
         CHAI(CHAn) = N : CHAn += 1 : DGV2RI = CHAn - 1
         DGV2控件Hide(False) : AF6DGV2_add1(DGV2RI, N) : AF6CHAsetup(DGV2RI)
     End Sub

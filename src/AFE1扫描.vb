@@ -52,8 +52,8 @@ Public Class AFE1扫描
         If Forminit Then Exit Sub
         Dim K As Integer = E1P(e.RowIndex), OLD As String = E1Namebuf(K)
         E1Namebuf(K) = 列表改名(DGV, e.RowIndex, OLD, E1Namebuf, E1P, E1num)
-        DGVnamechange(AF6数字信道1.DGV1, 9, OLD, E1Namebuf(K))
-        DGVnamechange(AFCA.DGV, 8, OLD, E1Namebuf(K))
+        DGVnamechange(AF6数字信道1.DGV1, DSCAN, OLD, E1Namebuf(K))
+        DGVnamechange(AFCA.DGV, JAscan, OLD, E1Namebuf(K))
     End Sub
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click
         If Forminit Then Exit Sub
@@ -68,8 +68,8 @@ Public Class AFE1扫描
     Private Sub BNdel_Click(sender As Object, e As EventArgs) Handles BNdel.Click
         If Forminit Then Exit Sub
         列表移除(E1P, E1z, E1num, E1DGV)
-        CHDvalueset(58, 1, E1DGV + 1, 0, 0, LangNone)
-        CHAvalueset(54, 1, E1DGV + 1, 0, 0, LangNone)
+        CHDvalueset(CHD扫描列表序号, 1, E1DGV + 1, 0, 0, LangNone)
+        CHAvalueset(CHA扫描列表序号, 1, E1DGV + 1, 0, 0, LangNone)
         Forminit = False
         AFE1setup(True, E1DGV) : E1BN控件状态更新(E1mbmax)
     End Sub

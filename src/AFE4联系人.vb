@@ -30,7 +30,7 @@ Public Class AFE4联系人
         Select Case e.ColumnIndex
             Case 1
                 If 名称可用(NS, E4P, E4Namebuf, E4num) Then
-                    DGVnamechange(AF6数字信道1.DGV1, 7, E4Namebuf(K), NS)
+                    DGVnamechange(AF6数字信道1.DGV1, D发射联系人, E4Namebuf(K), NS)
                     E4Namebuf(K) = NS
                 End If
                 DGV(1, e.RowIndex).Value = E4Namebuf(K)
@@ -76,7 +76,7 @@ Public Class AFE4联系人
         If Forminit Or E4DGV < 0 Or E4num < 2 Then Exit Sub
         Dim R As Integer = E4DGV
         列表移除(E4P, E4z, E4num, R)
-        CHDvalueset(48, 2, R + 1, 0, 0, "")
+        CHDvalueset(CHD联系人, 2, R + 1, 0, 0, "")
         接收组移除成员(R + 1)
         KL移除(1, R + 1)
         E5空组删除()

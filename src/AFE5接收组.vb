@@ -30,7 +30,7 @@ Public Class AFE5接收组
         If Forminit Or e.RowIndex < 0 Then Exit Sub
         Dim K As Integer = E5P(e.RowIndex), OLD As String = E5Namebuf(K)
         E5Namebuf(K) = 列表改名(DGV, e.RowIndex, OLD, E5Namebuf, E5P, E5num)
-        DGVnamechange(AF6数字信道1.DGV1, 8, OLD, E5Namebuf(K))
+        DGVnamechange(AF6数字信道1.DGV1, D接收组, OLD, E5Namebuf(K))
     End Sub
     '新接收组, 第一个联系人为成员 (无成员的组不会载入)
     Private Sub BNAdd_Click(sender As Object, e As EventArgs) Handles BNAdd.Click

@@ -73,7 +73,7 @@ Public Class AFE7加密
         If Forminit Or E7DGV < 0 Or E7num < 2 Then Exit Sub
         Dim R As Integer = E7DGV
         列表移除(E7P, E7Z, E7num, R)
-        CHDvalueset(61, 1, R + 1, 0, 0, "")
+        CHDvalueset(CHD加密密钥, 1, R + 1, 0, 0, "")
         AFE7setup(R)
     End Sub
     Private Sub BN关闭_Click(sender As Object, e As EventArgs) Handles BN关闭.Click

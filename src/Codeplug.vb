@@ -85,9 +85,9 @@ Module Codeplug
         Dim N As Integer
         If Not File.FileLoad(Path, File.WDAT, N) Then Return False
         Dim Old As Object = WWbackup()
-        WWclear(WW02, 30, 144, 68) : WWclear(WW04, 200, 16, 40) : WWclear(WW04, 32, 8016, 72)
-        WWclear(WW05, 16, 16, 48) : WWclear(WW06, 32, 16, 90) : WWclear(WW07, 16, 16, 68)
-        WWclear(WW08, 256, 16, 72) : WWclear(WWML, 32, 16, 516)
+        WWclear(WW02, E7max, E7J, E7n) : WWclear(WW04, E4max, E4J, E4n) : WWclear(WW04, E5max, E5J, E5n)
+        WWclear(WW05, EMmax, EMJ, EMn) : WWclear(WW06, E1max, E1J, E1n) : WWclear(WW07, E0max, E0J, E0n)
+        WWclear(WW08, CHmax, CHJ, CHwn) : WWclear(WWML, EMLmax, EMLJ, EMLn)
         Dim M As String = Modelname
         For I As Integer = 0 To N - 1
             Dim S As String = Trim(File.WDAT(I))

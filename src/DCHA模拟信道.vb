@@ -63,8 +63,8 @@ Module DCHA模拟信道
                 ' grid shows the same value in both columns.
                 FreqToCH(CH, Z, 40, Freq)
                 Dim revF As Double = Freq
-                .DGV.Item(2, L).Value = Freq		'接收
-                .DGV.Item(3, L).Value = Freq		'发射
+                .DGV.Item(JARXfreq, L).Value = Freq		'接收
+                .DGV.Item(JATXfreq, L).Value = Freq		'发射
                 ' With both frequencies equal, the offline flag (bit value 2 of byte 55) is
                 ' cleared.
                 If (Freq = revF) Then
@@ -80,7 +80,7 @@ Module DCHA模拟信道
                 ' 0-1 and sets level 2, e.g. &H9D becomes &H9E. Every channel shown is rewritten
                 ' this way.
                 CH(Z, 33) = BL And &HFC Or 2  '写入 功率级别A，有+-0级
-                .DGV.Item(4, L).Value = LangStr(245)
+                .DGV.Item(JA功率, L).Value = LangStr(245)
             Catch ex As Exception
             End Try
             BL = CH(Z, 33)
@@ -91,7 +91,7 @@ Module DCHA模拟信道
             If BY = 1 Then
                 St = LangStr(513)
             End If
-            .DGV.Item(5, L).Value = St
+            .DGV.Item(JArxonly, L).Value = St
 
             Dim Tone, TonV As Integer
             BL = CH(Z, 58)
@@ -99,13 +99,13 @@ Module DCHA模拟信道
             Try
                 TonV = Toneindex(Z, 58)
                 .CB亚音解码.SelectedIndex = TonV
-                .DGV.Item(6, L).Value = .CB亚音解码.SelectedItem
+                .DGV.Item(JRXtone, L).Value = .CB亚音解码.SelectedItem
             Catch ex As Exception
             End Try
             Try
                 .CB亚音编码.SelectedIndex = Toneindex(Z, 60)
                 St = .CB亚音编码.SelectedItem
-                .DGV.Item(7, L).Value = .CB亚音编码.SelectedItem
+                .DGV.Item(JTXtone, L).Value = .CB亚音编码.SelectedItem
             Catch ex As Exception
             End Try
             Try
@@ -117,7 +117,7 @@ Module DCHA模拟信道
             End Try
             ' This runs even if the selection above threw, so the cell then shows whatever the
             ' combo already had selected.
-            .DGV.Item(8, L).Value = .CB扫描列表A.SelectedItem
+            .DGV.Item(JAscan, L).Value = .CB扫描列表A.SelectedItem
         End With
 
         Forminit = False
@@ -466,7 +466,7 @@ Line10:
             Else
                 .BNdel.Enabled = False
             End If
-            If CHDn + CHAn = 256 Then
+            If CHDn + CHAn = CHmax Then
                 .BNadd.Enabled = False
             Else
                 .BNadd.Enabled = True
@@ -816,7 +816,7 @@ Line10:
             .CB扫描列表A.SelectedIndex = Index
             .CK自动开始扫描.Enabled = VBL(Index)
             CH(Ch1, 54) = Index  'P  内码存储
-            .DGV.Rows(DGV2RI).Cells(8).Value = .CB扫描列表A.SelectedItem
+            .DGV.Rows(DGV2RI).Cells(JAscan).Value = .CB扫描列表A.SelectedItem
             .LTScan.Visible = False
         End With
         Forminit = False

@@ -72,12 +72,12 @@ Module DCHD数字信道
             ' Bits 0-1 of byte 33 are forced to 2 in memory. The other bits are kept, and column 4
             ' always shows the same fixed text.
             CH(Z, 33) = (CH1 And &HFC) Or 2 '只接收
-            .DGV1(4, I).Value = LangStr(245)
+            .DGV1(DLTpower, I).Value = LangStr(245)
             CH1 = CH(Z, 34)
             CH2 = (CH(Z, 52) And &HF)
-            .DGV1(5, I).Value = CH2
+            .DGV1(DCC, I).Value = CH2
             CH2 = (CH(Z, 52) And &H20) \ &H20
-            .DGV1(6, I).Value = CH2 + 1
+            .DGV1(D时隙, I).Value = CH2 + 1
             M = CHCheckInt(CH, Z, 48, 0, E4num, "0")
 
             Runng = LangStr(1900)
@@ -85,16 +85,16 @@ Module DCHD数字信道
             If M > 0 Then
                 Runng = E4Namebuf(E4P(M - 1)) '联系人
             End If
-            .DGV1(7, I).Value = Runng
+            .DGV1(D发射联系人, I).Value = Runng
             M = CHCheckInt(CH, Z, 50, 0, E5num, "0")
             Runng = LangStr(1900)
             If M > 0 Then
                 Runng = E5Namebuf(E5P(M - 1)) '接收组
             End If
-            .DGV1(8, I).Value = Runng
+            .DGV1(D接收组, I).Value = Runng
             ' The scan list byte is 1-based like the contact and receive group fields, 0 = none.
             M = CHcheckByte(Z, 58, 0, E1num, "0")
-            .DGV1(9, I).Value = If(M > 0, E1Namebuf(E1P(M - 1)), LangStr(1900))
+            .DGV1(DSCAN, I).Value = If(M > 0, E1Namebuf(E1P(M - 1)), LangStr(1900))
         End With
         Forminit = False
     End Sub
@@ -540,7 +540,7 @@ Module DCHD数字信道
     Sub CHnum_Recount()
         With AF6数字信道1
             ' Analog and digital channels share 256 slots, and Sn is the number still free.
-            Dim Sn As Object = 256 - CHDn - CHAn
+            Dim Sn As Object = CHmax - CHDn - CHAn
             If Sn = 0 Then
                 .UPADDn.Enabled = False
                 .BNaddn.Enabled = False
@@ -869,7 +869,7 @@ Module DCHD数字信道
             Forminit = True
             CW = CH(Z, 61)
             ' Key numbers above 30 are treated as none.
-            If CW > 30 Then CW = 0
+            If CW > E7max Then CW = 0
             Try
                 ' Key 0 clears the encryption bit, encryption off clears the key, and a key with
                 ' the bit on forces the bit set, so byte 60 bit 0 and byte 61 stay consistent.
@@ -1009,7 +1009,7 @@ Module DCHD数字信道
                 .BNdel.Enabled = False
             End If
             ' Add is disabled once all 256 shared slots are used.
-            If CHDn + CHAn = 256 Then
+            If CHDn + CHAn = CHmax Then
 
                 .BNAdd.Enabled = False
             Else

@@ -569,14 +569,14 @@ Module D_Lang
                 Dim CHP As Integer = 16 + (CHI - 1) * 72
                 Dim CHTY As Byte = CH(CHI, 33) '信道编号 33
                 ' Every row's power cell gets text 245, whatever power the channel stores.
-                AF6数字信道1.DGV1(4, D).Value = LangStr(245)
+                AF6数字信道1.DGV1(DLTpower, D).Value = LangStr(245)
 
                 Dim k As Integer = CH(CHI, 48) '报警
                 If k = 0 Then
                     AF6数字信道1.LBcall.Text = ""
                     ' Channels with byte 48 equal to 0, and those whose contact (DDint at 50) is
                     ' 0, show the none text in columns 7 and 8. Other cells are left as they are.
-                    AF6数字信道1.DGV1(7, D).Value = LangNone
+                    AF6数字信道1.DGV1(D发射联系人, D).Value = LangNone
                 Else
                     ' LBcall is a single label rewritten on every pass, so after the loop it
                     ' reflects the last row only. LBcallTY 0 selects text 117.
@@ -584,7 +584,7 @@ Module D_Lang
                 End If
                 k = DDint(CH, CHI, 50)  '联系人
                 If k = 0 Then '单呼
-                    AF6数字信道1.DGV1(8, D).Value = LangNone
+                    AF6数字信道1.DGV1(D接收组, D).Value = LangNone
                 End If
             Next
             Forminit = False
@@ -759,7 +759,7 @@ Module D_Lang
                 '01 只收 10 脱网 11 VOLTE
                 Dim CHTY As Object = CH(CHI, 33) And 3
 
-                AFCA.DGV(4, D).Value = LangStr(245) '发射功率行 直接改语言文件不好
+                AFCA.DGV(JA功率, D).Value = LangStr(245) '发射功率行 直接改语言文件不好
 
                 Try
                     '无亚音 缺位 
@@ -779,7 +779,7 @@ Module D_Lang
                 End If
                 ' Column 5 gets the same two texts as LTrxonly items 1 and 0, so the cell text
                 ' matches one of the list entries in the current language.
-                AFCA.DGV(5, D).Value = RxOnlyText
+                AFCA.DGV(JArxonly, D).Value = RxOnlyText
             Next
         End If
     End Sub
@@ -793,7 +793,7 @@ Module D_Lang
                 Dim DV = .DGV(j, L).Value
                 ' Only the Chinese and English none words are recognised here. A cell holding any
                 ' other text, such as a contact name, is left unchanged.
-                If DV = "无" OrElse DV = "None" Then
+                If DV = LangNoneCN OrElse DV = LangNoneEN Then
                     .DGV(j, L).Value = LangNone
                 End If
             Catch ex As Exception

@@ -40,7 +40,7 @@ Module D_ReadToLoad
         Catch ex As Exception
         End Try
 
-        E1BN控件状态更新(16)
+        E1BN控件状态更新(E1mbmax)
         AFE7setup(E7DGV)
     End Sub
 
@@ -55,7 +55,7 @@ Module D_ReadToLoad
         RR05 = New Byte(790) {}
         RR06 = New Byte(2898) {}
         RR07 = New Byte(1106) {}
-        WWclear(RR08, 256, 16, 72)
+        WWclear(RR08, CHmax, CHJ, CHwn)
         RR0A = New Byte(52) {}
         RRFF = New Byte(618) {}
         RR32 = New Byte(50) {}
@@ -85,7 +85,7 @@ Module D_ReadToLoad
             Case LangStr(16)
                 Dim RunCode As Boolean
                 D_ReadE1.AFE1setup(True, E1DGV)
-                E1BN控件状态更新(16)
+                E1BN控件状态更新(E1mbmax)
             Case LangStr(17)
                 AF6DGV1_INIT()
                 AF6CHDsetup(DGV1RI)

@@ -29,7 +29,7 @@ Module Dmessage
                 Case 1
                     .BNAdd.Enabled = True
                     .BNdel.Enabled = False
-                Case 32
+                Case EMLmax
                     .BNAdd.Enabled = True
                     .BNdel.Enabled = True
                 Case Else
@@ -46,7 +46,7 @@ Module Dmessage
                 Case 1
                     .BNAdd.Enabled = True
                     .BNdel.Enabled = False
-                Case 32
+                Case EMLmax
                     .BNAdd.Enabled = True
                     .BNdel.Enabled = True
                 Case Else

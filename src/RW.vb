@@ -106,12 +106,12 @@ Module RW
                 GoTo LoopNext
             End If
             bn = Dint(RR07, P + 34)
-            If bn > 16 Then
+            If bn > E0mbmax Then
                 运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,成员数出界=" & bn)
                 Errn = Errn + 1
                 ' Clamping to 16 keeps the member loop inside the 68-byte record, because the 16th
                 ' member sits at +66 and +67.
-                bn = 16
+                bn = E0mbmax
             End If
 
             If bn > 0 Then
@@ -120,7 +120,7 @@ Module RW
                         bn1 = Dint(RR07, P + 36 + i * 2)
                         ' Members must lie in 1 to 256. A bad member is reported, but the record
                         ' still counts.
-                        If bn1 = 0 Or bn1 > 256 Then
+                        If bn1 = 0 Or bn1 > CHmax Then
                             运行记录用时(Disp, True, "Read区域 第" & j + 1 & "列,信道成员[" & i + 1 & "]列号出界=" & bn1)
                             Errn = Errn + 1
                         End If
@@ -153,7 +153,7 @@ LoopNext:
         Dim DS As Object
 
         E0num = 0
-        EindexClear(E0P, E0z, 16)
+        EindexClear(E0P, E0z, E0max)
         Dim k, mm As Integer
         mm = 0
         For k = 0 To 15
@@ -172,7 +172,7 @@ LoopNext:
             Try
                 For j = 0 To nn - 1 '成员
                     mb = Dint(D, P + 36 + j * 2)
-                    If mb = 0 Or mb > 256 Then
+                    If mb = 0 Or mb > CHmax Then
                         mm = mm + 1
                         DtoE0 = False
                         Exit Function
@@ -209,7 +209,7 @@ LoopNext:
         Dim DS() As Byte
 
         E1num = 0
-        EindexClear(E1P, E1z, 32)
+        EindexClear(E1P, E1z, E1max)
         m = 0
         For j = 0 To 31
             ' There are 32 records of 90 bytes. The member count is at +56 and the two-byte
@@ -230,7 +230,7 @@ LoopNext:
                 For k = 0 To nn - 1 '成员
                     IDX = Dint(D, P + 58 + k * 2)
                     ' A member above 256 fails, while 0 passes here, unlike DtoE0.
-                    If IDX > 256 Then
+                    If IDX > CHmax Then
                         m = m + 1
                         DtoE1 = False
                         Exit Function
@@ -280,7 +280,7 @@ LoopNext:
             If cx = 65535 Or cx = 0 Then
                 Continue For
             End If
-            If cx > 200 Then
+            If cx > E4max Then
                 NG(i) = "E4 第" & k + 1 & "列, 列号超出列表总数 " & cx
                 i = i + 1
             End If
@@ -301,7 +301,7 @@ LoopNext:
             ALLcall = AF1_Setup基本信息.WWtoID(D, P + 32)
             ' 16777215 is the 24-bit all-ones value. More than one such record is noted as a
             ' repeat.
-            If ALLcall = 16777215 Then
+            If ALLcall = E4IDall Then
                 cx1 = cx1 + 1
                 If cx1 > 1 Then
                     NG(i) = "E4 第" & k + 1 & "列, 全呼笔数重复 "
@@ -310,7 +310,7 @@ LoopNext:
             Else
                 ' Only this check changes the result. An ID of 0, or above 16776415 other than
                 ' 16777215, returns False and stops the scan.
-                If ALLcall = 0 Or ALLcall > 16776415 Then
+                If ALLcall = 0 Or ALLcall > E4IDmax Then
                     Runng = " 第" & (k + 1) & "列 ID =0:"
                     运行记录(Disp, True, Runng)
                     DtoE4_check = False
@@ -325,14 +325,14 @@ LoopNext:
         Dim DS, d1, d2, d3 As Object
         Dim allCall As Integer
         allCall = 0 : m = 0
-        EindexClear(E4P, E4z, 200)
+        EindexClear(E4P, E4z, E4max)
         E4num = 0
         For j = 0 To 199 '199
             P = JJ + j * 40
             DS = Array_string(D, P, P + 40 - 1)
             If wn = 1 Then SSS = D(P + LNP)
             If wn = 2 Then SSS = Dint(D, P + LNP)
-            If SSS > 200 Or SSS = 0 Then GoTo LoopNext
+            If SSS > E4max Or SSS = 0 Then GoTo LoopNext
             IDX = D(P + 36)
             ' Only types 0 to 2 are allowed, with at most one type-2 record. Either violation ends
             ' the load.
@@ -388,7 +388,7 @@ LoopNext:
 
         Runng = ""
         E5num = 0
-        EindexClear(E5P, E5z, 32)
+        EindexClear(E5P, E5z, E5max)
         mm = 0
         ' Any exception that escapes a record stops the remaining records and counts as one error.
         Try
@@ -397,12 +397,12 @@ LoopNext:
                 DS = Array_string(D, P, P + 72 - 1)
                 CC = SC.WW04(P + 65)
                 If wn = 1 Then SSS = D(P + LNP)
-                If SSS > 32 Or SSS = 0 Then GoTo LoopNext
+                If SSS > E5max Or SSS = 0 Then GoTo LoopNext
                 nn = D(P + 64)
                 If nn = 0 Or nn = 255 Then GoTo LoopNext
                 ' Sixteen members at two bytes each fill +32 to +63, right up to the count byte at
                 ' +64.
-                If nn > 16 Then
+                If nn > E5mbmax Then
                     Runng = "第" & SSS & "列成员数" & nn & ">16"
                     运行记录用时(Disp, True, Runng)
                     DtoE5 = False
@@ -458,7 +458,7 @@ LoopNext:
         Dim NFV As String
         Dim B1 As Byte
         mm = 0
-        EindexClear(E7P, E7Z, 30)
+        EindexClear(E7P, E7Z, E7max)
         E7num = 0
         ' Slot 0 holds a fixed language label, and keys use slots 1 to 30.
         E7Namebuf(0) = D_Lang.LangStr(600)
@@ -466,7 +466,7 @@ LoopNext:
             P = JJ + SSS * 68
             DS = Array_string(SC.RR02, P, P + 68 - 1)
             If wn = 1 Then j = D(P + LNP)
-            If j > 30 Or j = 0 Then GoTo LoopNext
+            If j > E7max Or j = 0 Then GoTo LoopNext
             E7ID(j) = j
             E7Namebuf(j) = DDtoUniName(D, P + 4, WorkAliasLength)  '数据存储
             E7Z(j) = 1
@@ -501,10 +501,10 @@ LoopNext:
             E7num = E7num + 1
 LoopNext:
         Next
-        kl = D(140)
+        kl = D(E7EncryptCfg)
         ' Byte 140 of D is set to 66 unless it already holds 66 or 67. This offset does not move
         ' with JJ.
-        If (kl <> 66 And kl <> 67) Then D(140) = 66
+        If (kl <> 66 And kl <> 67) Then D(E7EncryptCfg) = 66
         If mm > 0 Then
             运行记录用时(Disp, True, "DtoE7加密 数据异常" & mm & "笔")
             DtoE7 = False
@@ -517,14 +517,14 @@ LoopNext:
         Dim SSS, j, n As Integer
         Dim DS As Object
         n = 0
-        EindexClear(EMP, EMz, 16)
+        EindexClear(EMP, EMz, EMmax)
         EMnum = 0
         For j = 0 To 15
             P = JJ + j * 48
             If wn = 1 Then SSS = D(P + LNP)
             If SSS = -1 Then n = n + 1
             If SSS = 255 Or SSS = 0 Then Continue For
-            If SSS > 16 Then
+            If SSS > EMmax Then
                 运行记录用时(Disp, True, "DtoEM数字告警 [" & j + 1 & "]列号出界 " & SSS)
                 n = n + 1
                 Continue For
@@ -572,13 +572,13 @@ LoopNext:
         Dim NN, j, i, mm, AA, m1 As Integer
         Dim DS As Object
         Errn = 0
-        EindexClear(EMLP, EMLz, 32)
+        EindexClear(EMLP, EMLz, EMLmax)
         EMLnum = 0
         For i = 0 To 31
             P = JJ + i * 516
             If wn = 2 Then NN = D(P + LNP)
             If NN = 65535 Or NN = 0 Then Continue For
-            If NN > 32 Then GoTo LoopNext
+            If NN > EMLmax Then GoTo LoopNext
             j = Dint(D, P + 2)
             ' The stored name length counts two-byte units, so a length of 5 means 10 bytes read
             ' from +4.
@@ -606,7 +606,7 @@ LoopNext:
         Dim aID1(257), aID2(257), AXID(256) As Integer
 
         ' Every table is reset first, so slots of records absent this time do not keep old values.
-        For i = 0 To 256
+        For i = 0 To CHmax
             CHDI(i) = 0
             CHAI(i) = 0
             CHP(i) = 0
@@ -680,7 +680,7 @@ LoopNext:
         ' Lists are built by walking AXID from 1 to 256, so CHDI and CHAI follow AXID order, not
         ' record position. For example, type-0 records at positions 3 and 7 with AXID 2 and 1 give
         ' CHDI = 7, 3. An AXID of 0 never enters a list.
-        For i = 1 To 256
+        For i = 1 To CHmax
             j = aID2(i)
             If j <> -1 Then
                 CHP(j) = j
@@ -689,7 +689,7 @@ LoopNext:
             End If
         Next
         CHAn = 0
-        For i = 1 To 256
+        For i = 1 To CHmax
             j = aID1(i)
             If j <> -1 Then
                 CHP(j) = j

@@ -87,12 +87,12 @@ Module RWW0
 		Dim txt As String, II As Integer
 		txt = WriteDate_Get()
 		For II = 0 To Len(txt) - 1
-			P = 64 + II
+			P = P1写频日期 + II
 			WW01(P) = Asc(Mid(txt, II + 1, 1))
 		Next
-		别名回存WW(WW01, 224, AF1.TT序列号.Text)	'不能写0x0FFF选项.发数据帧不正确.
+		别名回存WW(WW01, P1序列号, AF1.TT序列号.Text)	'不能写0x0FFF选项.发数据帧不正确.
 		别名回存WW(WW01, 160, Modelname)
-		UpdataNameD(WW01, 96, Trim(ProgVerDF))
+		UpdataNameD(WW01, P1CPS软件版本, Trim(ProgVerDF))
 		WW01(104) = 255
 		WW01(105) = 255
 		txt = Trim(ProgDateDF)
@@ -100,7 +100,7 @@ Module RWW0
 
 		' When the read value is still the placeholder, the default is written instead.
 		If MCUversionR = "-.-.-.-" Then MCUversionR = MCUversionDF
-		UpdataNameD(WW01, 192, Trim(MCUversionR))
+		UpdataNameD(WW01, P1固件, Trim(MCUversionR))
 		If MCUDateR = "----/--/--" Then MCUDateR = MCUDateDF
 		STRtoD(WW01, 208, Trim(MCUDateR), 10, 255)
 		'MCUlanguageRW.Text 不处理
@@ -115,7 +115,7 @@ Module RWW0
 		Dim KeyV As Object
 		Dim ALen, iiNum, YN As Object
 		WW02(141) = E7coden
-		WWclear(WW02, 30, 144, 68)
+		WWclear(WW02, E7max, E7J, E7n)
 
 		Dim FIX, NNN, JJ, KK As Integer
 		Try
@@ -171,7 +171,7 @@ Module RWW0
 	'************************************************************   通道表  (M级)
 	Public Function 回存WW04() As Boolean
 
-		WWclear(WW04, 200, 16, 40)
+		WWclear(WW04, E4max, E4J, E4n)
 		Dim N As Integer
 		Dim E4P_Value As Object
 		For N = 0 To E4num - 1
@@ -193,7 +193,7 @@ Module RWW0
 	End Function
 	'5.5G频段设置******************************************
 	Public Function 回存WW04E5() As Boolean
-		WWclear(WW04, 32, 8016, 72)
+		WWclear(WW04, E5max, E5J, E5n)
 		Dim E5P_Value As Object
 		Dim LM, II As Object
 		Dim ID1 As Integer
@@ -221,7 +221,7 @@ Module RWW0
 	'************************************************************   短信分组表  (M级)
 	Public Function 回存WW05() As Boolean
 
-		WWclear(WW05, 16, 16, 48)
+		WWclear(WW05, EMmax, EMJ, EMn)
 		Dim N, M As Integer
 		Dim EMP_Value As Object
 		For N = 0 To EMnum - 1
@@ -246,7 +246,7 @@ Module RWW0
 	End Function
 	'************************************************************   扫描设置表 (M级)
 	Public Function 回存WW06_扫描() As Boolean
-		WWclear(WW06, 32, 16, 90)
+		WWclear(WW06, E1max, E1J, E1n)
 		Dim N, M As Integer, E1P_Value As Object, MC As Object, MM As Object
 		For N = 0 To E1num - 1
 			Try
@@ -280,7 +280,7 @@ Module RWW0
 	'************************************************************   区域名称表 (M级)
 	Public Function 回存WW07_区域() As Boolean
 
-		WWclear(WW07, 16, 16, 68)
+		WWclear(WW07, E0max, E0J, E0n)
 		Dim N As Integer, M As Object
 		Dim E0P_Value As Object
 		For N = 0 To E0num - 1
@@ -307,7 +307,7 @@ Module RWW0
 	'***************************************************************************************************
 	'  短信 M级 模版  单头+模版
 	Public Function 回存WWML_短信() As Boolean
-		WWclear(WWML, 32, 16, 516)
+		WWclear(WWML, EMLmax, EMLJ, EMLn)
 		' A count other than one is only logged, and every template is still packed.
 		If EMLnum <> 1 Then
 			运行记录用时(TVDebug, True, " EMLnum=" & EMLnum, 0)
@@ -343,8 +343,8 @@ Module RWW0
 		Dim CHtotal As Integer
 		Dim N As Integer
 		CHtotal = CHDn + CHAn
-		WWclear(WW08, 256, 16, 72)
-		For N = 1 To 256
+		WWclear(WW08, CHmax, CHJ, CHwn)
+		For N = 1 To CHmax
 			' Channels in neither list keep 255 in columns 66, 67, 70 and 71.
 			CH(N, 70) = 255
 			CH(N, 71) = 255

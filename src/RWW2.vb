@@ -331,7 +331,7 @@ Module WWtoE0E1
         Dim EZZ, N As Integer
         Dim s As Object
         E0num = 0
-        EindexClear(E0P, E0z, 16)
+        EindexClear(E0P, E0z, E0max)
         EZZ = 0
         For N = 0 To 15
             P = JJ + N * 68
@@ -353,7 +353,7 @@ Module WWtoE0E1
                     NN = Dint(D, P + 36 + i * 2)
                     ' Each entry must lie in 1..256. The first bad one ends the whole load with
                     ' False.
-                    If NN = 0 Or NN > 256 Then
+                    If NN = 0 Or NN > CHmax Then
                         EZZ = EZZ + 1
                         Return False
                     End If
@@ -376,7 +376,7 @@ Module WWtoE0E1
         Dim EZZ, N, NN As Integer
         Dim E, EE, R As Integer
         E1num = 0
-        EindexClear(E1P, E1z, 32)
+        EindexClear(E1P, E1z, E1max)
         EZZ = 0
         For N = 0 To 31
             ' There are 32 records of 90 bytes from JJ. The entry count is the word at offset 56,
@@ -397,7 +397,7 @@ Module WWtoE0E1
                 For i = 0 To E - 1
                     NN = Dint(D, P + 58 + i * 2)
                     ' Unlike E0, zero entries are accepted here; only values above 256 fail.
-                    If NN > 256 Then
+                    If NN > CHmax Then
                         EZZ = EZZ + 1
                         Return False
                     End If

@@ -27,7 +27,7 @@ Public Class SettingsTests
                Fs.AF1.TT序列号.Text = "SN-43"
                Begin().CloseToolStripMenuItem.PerformClick() '页面关闭后保存
                SaveNewOpen()
-               Assert.Equal("SN-43", DDtoUniName(WW01, 224, 16))
+               Assert.Equal("SN-43", DDtoUniName(WW01, P1序列号, 16))
                Begin().PageOpen(Fs.AF1, 11)
                Fs.AF1.TT序列号.Text = ""                      '序列号清空, 其后的硬件版本不变
                SaveNewOpen()
