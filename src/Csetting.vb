@@ -134,9 +134,7 @@ Module Csetting
         Next
     End Sub
     Private Sub ModelMenuitem_click(sender As System.Object, e As System.EventArgs)
-        Dim CMDD As String
-        CMDD = sender.text
-        Modelname = CMDD
+        Modelname = sender.text
         LS(0, 10) = Modelname
         LS(1, 10) = Modelname
         LS(2, 10) = Modelname
@@ -218,8 +216,7 @@ Module Csetting
         Setting += 1
         SettingLines(Setting) = "Comport = " & ComportINI
         Setnum = Setting + 1
-        Dim filename As String = Application.StartupPath & "\Setting.ini"
-        FileSave11(filename, SettingLines, Setting + 1, True)
+        FileSave11(Application.StartupPath & "\Setting.ini", SettingLines, Setting + 1, True)
     End Sub
 
     ''' <summary>

@@ -14,7 +14,6 @@ Module DCHA模拟信道
         Forminit = True
         SC_FREQ.Freqrange(F终止频率, F起始频率)
 
-        Dim Chi As Integer
         With AFCA
             .DGV.Rows.Clear()
             .CB信道编号.Items.Clear()
@@ -27,8 +26,7 @@ Module DCHA模拟信道
                 .Panel2.Enabled = True
             End If
             For L = 0 To CHAn - 1
-                Chi = CHAI(L)
-                AF6DGV2_add1(L, Chi)
+                AF6DGV2_add1(L, CHAI(L))
             Next L
             .DGV.Refresh()
         End With
@@ -93,12 +91,10 @@ Module DCHA模拟信道
             End If
             .DGV.Item(JArxonly, L).Value = St
 
-            Dim Tone, TonV As Integer
             BL = CH(Z, 58)
             BY = CH(Z, 59)
             Try
-                TonV = Toneindex(Z, 58)
-                .CB亚音解码.SelectedIndex = TonV
+                .CB亚音解码.SelectedIndex = Toneindex(Z, 58)
                 .DGV.Item(JRXtone, L).Value = .CB亚音解码.SelectedItem
             Catch ex As Exception
             End Try
@@ -160,7 +156,6 @@ Module DCHA模拟信道
         Dim Oz1 As Object
         Dim EU频率 As Double
         Dim 信道频率 As Double
-        Dim Index As Integer   '识别内码修改
         Dim Chi As Integer '读取CH内码编号
         Chi = CHAI(L)
         With AFCA
@@ -233,8 +228,7 @@ Module DCHA模拟信道
             Try
                 ' The dropdown height leaves room for E1num lists plus the "none" entry and one
                 ' more row.
-                Dim h As Integer = .CB扫描列表A.ItemHeight * (E1num + 2)
-                .CB扫描列表A.DropDownHeight = h
+                .CB扫描列表A.DropDownHeight = .CB扫描列表A.ItemHeight * (E1num + 2)
             Catch
             End Try
             .ToolTip1.SetToolTip(.CB扫描列表A, .CB扫描列表A.SelectedItem) '提示显示具体的数值
@@ -275,13 +269,11 @@ Module DCHA模拟信道
             .CB功率级别A.SelectedIndex = 0
 
             Try
-                Index = Toneindex(Chi, 58)
-                .CB亚音解码.SelectedIndex = Index
+                .CB亚音解码.SelectedIndex = Toneindex(Chi, 58)
             Catch ex As Exception
             End Try
             Try
-                Index = Toneindex(Chi, 60)
-                .CB亚音编码.SelectedIndex = Index
+                .CB亚音编码.SelectedIndex = Toneindex(Chi, 60)
             Catch ex As Exception
             End Try
             BY = DDCheck(CH, Chi, 52, 0, 16, 0, "紧急报警系统")

@@ -284,8 +284,7 @@ Module DCHD数字信道
 
             End Try
 
-            Dim Modes As Integer = ModelType
-            Select Case Modes
+            Select Case ModelType
                 ' Model 9 keeps the timeout in 3..36, written back, with combo index = value - 3
                 ' (stored 10 shows index 7).
                 Case 9
@@ -437,10 +436,8 @@ Module DCHD数字信道
                         .CK自动开始扫描.Enabled = VBL(KC)
                 End Select
 
-                Dim J As Integer
                 Try
-                    J = .CB扫描列表.ItemHeight * (E1num + 2)
-                    .CB扫描列表.DropDownHeight = J
+                    .CB扫描列表.DropDownHeight = .CB扫描列表.ItemHeight * (E1num + 2)
                 Catch ex As Exception
 
                 End Try
@@ -510,8 +507,7 @@ Module DCHD数字信道
             LA = 62
             CW1 = CH(SN, LA) '直通双时隙
             CW1 = CH(SN, LA) And 8
-            Dim FA As Object = VBL(CW1)
-            .CK直通双时隙.Checked = FA
+            .CK直通双时隙.Checked = VBL(CW1)
             CW1 = CH(SN, 53)
             ' Byte 53 is always forced to 1.
             If CW1 <> 1 Then

@@ -1,7 +1,6 @@
 Module DFreq
     Public EUFREQ(16) As Double                                '欧标无线电频道 
     Public Sub EUfreq_CREAT()                       '创建欧标无线电频道
-        Dim a As Double
         Dim S As String
 
         ' Channels are 12.5 kHz apart: index i holds 446.00625 + i * 0.0125 MHz, so index 3 is
@@ -26,8 +25,7 @@ Module DFreq
         Dim i As Integer
 
         For i = 0 To 15
-            a = EUFREQ(i)
-            S = a.ToString
+            S = EUFREQ(i).ToString
             ' Items(i) replaces an existing entry, so each list must already hold at least 16
             ' items.
             AFCA.CB接收频率.Items(i) = S
@@ -53,7 +51,6 @@ Module DFreq
     End Function
     Public Sub EUFREQCB(ByVal FF As Double, ByVal CB As ComboBox)
         Dim a As Integer
-        Dim ERR As Exception
         a = EUfreqFind(FF)
         Try
             Forminit = True
@@ -61,19 +58,16 @@ Module DFreq
             CB.SelectedIndex = a
 
         Catch ex As Exception
-            ERR = ex
         End Try
         Forminit = False
     End Sub
     Public Sub EUFREQLT(ByVal FF As Double, ByVal CB As ListBox)
         Dim a As Integer
-        Dim ERR As Exception
         a = EUfreqFind(FF)
         Try
             Forminit = True
             CB.SelectedIndex = a
         Catch ex As Exception
-            ERR = ex
         End Try
         Forminit = False
     End Sub

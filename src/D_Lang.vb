@@ -853,8 +853,7 @@ Module D_Lang
             .LBPriority1.Text = LangStr(296) & 1
             .LBPriority2.Text = LangStr(296) & 2
 
-            Dim Ci1 = .LBPCH1.Text
-            Select Case Ci1
+            Select Case .LBPCH1.Text
                 ' A label still showing "none" in either language, or empty, is reset to the
                 ' current none text. A channel name shown there is kept.
                 Case LS(0, 600), LS(1, 600), ""
@@ -862,8 +861,7 @@ Module D_Lang
                 Case Else
 
             End Select
-            Dim Ci2 = .LBPCH2.Text
-            Select Case Ci2
+            Select Case .LBPCH2.Text
                 Case LS(0, 600), LS(1, 600), ""
                     .LBPCH2.Text = LangStr(600) ' "无";
                 Case Else
@@ -911,10 +909,9 @@ Module D_Lang
             Dim Dcount As Integer = .DGV.Rows.Count
             If Dcount > 0 Then
                 For D = 0 To Dcount - 1
-                    Dim h = E4P(D)
                     ' E4P maps a grid row to a contact index. Call type 0..2 gives texts 117..119,
                     ' the same texts as 呼叫类型(0..2).
-                    .DGV.Rows(D).Cells(3).Value = LangStr(117 + E4TY(h))
+                    .DGV.Rows(D).Cells(3).Value = LangStr(117 + E4TY(E4P(D)))
                 Next
             End If
         End With

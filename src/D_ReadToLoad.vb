@@ -4,7 +4,6 @@ Module D_ReadToLoad
     ''' of freshly read data.
     ''' </summary>
     Public Sub ALL_LoadformOP()
-        Dim J As Byte = CH(1, 57)
         E4DGV = 0
         EMDGV = 0
         EMLDGV = 0
@@ -67,7 +66,6 @@ Module D_ReadToLoad
         ' With no tabs there is no selected tab to read, so the method stops here.
         If AF.TC.TabPages.Count = 0 Then Exit Sub
         Forminit = False
-        Dim BL As Boolean
         ' Only the tab on screen is refreshed. It is found by its localized title, so the LangStr
         ' indexes here must match the ones used for the tab titles.
         Select Case AF.TC.SelectedTab.Text
@@ -83,7 +81,6 @@ Module D_ReadToLoad
                 AFE0setup(True, E0DGV)
                 AFE0bnset()
             Case LangStr(16)
-                Dim RunCode As Boolean
                 D_ReadE1.AFE1setup(True, E1DGV)
                 E1BN控件状态更新(E1mbmax)
             Case LangStr(17)
@@ -243,11 +240,9 @@ Module D_ReadToLoad
         AF.TC.ResetText()
         ' Pending UI messages are processed before the tab titles are read.
         Application.DoEvents()
-        Dim T As String
         With AF.TC.TabPages
             For i As Integer = 0 To .Count - 1
-                T = .Item(i).Text
-                If T = s Then Return i
+                If .Item(i).Text = s Then Return i
             Next
         End With
         ' -2 means no tab has title s. Otherwise the index of the first exact match is returned.
@@ -257,11 +252,9 @@ Module D_ReadToLoad
         AF.TC.Refresh()
         AF.TC.ResetText()
         Application.DoEvents()
-        Dim T As String
         With AF.TC.TabPages
             For i As Integer = 0 To .Count - 1
-                T = .Item(i).Text
-                If T = s Then Return True
+                If .Item(i).Text = s Then Return True
             Next
         End With
         Return False

@@ -61,8 +61,7 @@ Module RW
                 ng = True
             Else
                 If Uart3.CommPortCfm(441) = False Then
-                    Dim tmpS = UCase(AF.SerialPort1.PortName)
-                    FormMsgBox1(D_Lang.LangStr(500), 441, tmpS & " " & D_Lang.LangStr(529))
+                    FormMsgBox1(D_Lang.LangStr(500), 441, UCase(AF.SerialPort1.PortName) & " " & D_Lang.LangStr(529))
                     ng = True
                 End If
             End If

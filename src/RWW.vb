@@ -117,7 +117,7 @@ Module RWW0
 		WW02(141) = E7coden
 		WWclear(WW02, E7max, E7J, E7n)
 
-		Dim FIX, NNN, JJ, KK As Integer
+		Dim FIX, JJ, KK As Integer
 		Try
 			For KK = 0 To E7num - 1
 				II = KK
@@ -141,8 +141,7 @@ Module RWW0
 				KeyV = KeyV & "FF"
 				FIX = Len(KeyV) Mod 8
 				If FIX > 0 Then
-					NNN = FIX
-					For JJ = 1 To NNN
+					For JJ = 1 To FIX
 						KeyV = KeyV & "F"
 					Next JJ
 				End If

@@ -233,7 +233,7 @@ ErrorHandler:
             ' the front, and slots past Com可用清单n may still hold a status.
             Com可用清单(i) = m
             If m = 0 Then
-                tt &= CStr(j)
+                tt &= j
                 If i <> ComListn Then tt &= ","
                 temp = temp + 1
                 Com可用清单(temp) = "COM" & j.ToString

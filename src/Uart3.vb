@@ -162,7 +162,7 @@ Module Uart3
             m = 端口状态检查(j)
             Com可用清单(i) = m
             If m = 0 Then
-                tt &= CStr(j)
+                tt &= j
                 If i <> ComListn Then tt &= ","
                 temp = temp + 1
                 Com可用清单(temp) = "COM" & j.ToString
