@@ -456,7 +456,7 @@ Module Adim
     Public DataEM(16, 48), CopyDataEM(16, 48) As Byte
     Public EMP(16), EMz(16) As Integer
     Public EMNamebuf(16) As String
-    Public EMDGV As Integer 'E0DataGridview1的行列序号
+    Public EMDGV As Integer 'EM 告警页 DGV 的行号
     Public 报警跳转信道List(256) As Integer
     Public E0Namebuf(16) As String
     Public E0M(16, 16) As Integer

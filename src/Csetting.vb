@@ -4,7 +4,7 @@ Module Csetting
     Public DEbugWrite As String, Setnum As Int16
     Public DebugeVisible As Boolean = False      'false不显示debug
 
-    Public LS(3, 2000) As String '[向量] :(0TBN/1HEX/2DEC,起始点)
+    Public LS(3, 2000) As String '语言表 LS(语言代码 0中文/1English/2韩文, 文字序号)
     Public SettingLines(1000) As String, SetINI(1000) As String, ComportINI As String = ""
     Public Version As String = "1.0.0.0"
     Public UpDataLoad As String, Filepath As String

@@ -46,9 +46,9 @@ Module DCHA模拟信道
                 .DGV.Rows.Add(1)
                 .DGV.Item(0, L).Value = L + 1  '序号
                 .DGV.Item(1, L).Value = CHname(Z)  '别名
-                Dim Freq As Double = CHFreqMHz(Z, 36)   '读取信道发射频率
+                Dim Freq As Double = CHFreqMHz(Z, 36)   '读取信道接收频率
 
-                ' A transmit frequency not found in the EU table is replaced by the first table
+                ' A receive frequency not found in the EU table is replaced by the first table
                 ' entry and written back to byte 36.
                 Dim EUNum As Object = DFreq.EUfreqFind(Freq)
                 If EUNum = -1 Then '无法识别的频率，还原为初始默认频率
@@ -57,7 +57,7 @@ Module DCHA模拟信道
 	                FreqToCH(CH, Z, 36, Freq)
                 End If
 
-                ' The receive frequency at byte 40 is always written equal to transmit, so the
+                ' The transmit frequency at byte 40 is always written equal to receive, so the
                 ' grid shows the same value in both columns.
                 FreqToCH(CH, Z, 40, Freq)
                 Dim revF As Double = Freq
@@ -170,7 +170,7 @@ Module DCHA模拟信道
             Catch ex As Exception
             End Try
             Try '信道频率与EU识别
-                信道频率 = CHFreqMHz(Chi, 36)   '读取信道发射频率
+                信道频率 = CHFreqMHz(Chi, 36)   '读取信道接收频率
                 ' L is reused here as the frequency table index, so the row number passed in is no
                 ' longer available below this point.
                 L = DFreq.EUfreqFind(信道频率)   '识别EU数组编号
@@ -179,7 +179,7 @@ Module DCHA模拟信道
                     信道频率 = DFreq.EUFREQ(0)
                     FreqToCH(CH, Chi, 36, 信道频率)
                 End If
-                ' Receive is taken equal to transmit, so normally the simplex branch below runs.
+                ' Transmit is taken equal to receive, so normally the simplex branch below runs.
                 ' That branch disables the offline box and clears bit value 2 of byte 55.
                 EU频率 = 信道频率   '默认为单工
                 .CB接收频率.SelectedIndex = L

@@ -71,7 +71,7 @@ Module DCHD数字信道
             CH1 = CH(Z, 33)
             ' Bits 0-1 of byte 33 are forced to 2 in memory. The other bits are kept, and column 4
             ' always shows the same fixed text.
-            CH(Z, 33) = (CH1 And &HFC) Or 2 '只接收
+            CH(Z, 33) = (CH1 And &HFC) Or 2 '功率级别
             .DGV1(DLTpower, I).Value = LangStr(245)
             CH1 = CH(Z, 34)
             CH2 = (CH(Z, 52) And &HF)
@@ -243,7 +243,7 @@ Module DCHD数字信道
 
             Dim CW As Byte
             Dim CH1 As Byte = CH(SN, 33)
-            ' CH1 keeps the byte from before the forced mode bits. Bit 6 (receive only) is read
+            ' CH1 keeps the byte from before the forced power bits. Bit 6 (receive only) is read
             ' from it and is not changed by the mask.
             CH(SN, 33) = (CH1 And &HFC) Or 2  '
             Try

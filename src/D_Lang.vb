@@ -29,12 +29,12 @@ Module D_Lang
             .HELPToolStripMenuItem.Text = LangStr(7)
             .MenuItemAbout.Text = LangStr(6) & ".."
 
-            ' 菜单 语音反馈菜单
+            ' 文件菜单: 新建/打开/保存
             .NewToolStripMenuItem.Text = LangStr(92)
             .OpenToolStripMenuItem.Text = LangStr(93)
             .SaveToolStripMenuItem.Text = LangStr(94)
 
-            '菜单语言 频道扫描菜单
+            '设置菜单: 串口, 语言
             .ToolStripCOM.Text = LangStr(99)
             .LChinese.Text = LangStr(96)
             .LEnglish.Text = LangStr(97)
@@ -269,24 +269,24 @@ Module D_Lang
             Forminit = True
             If .LT模式.Items.Count = 2 Then
                 .LT模式.Items.Item(0) = LangStr(246) '开关
-                .LT模式.Items.Item(1) = LangStr(165) '; "模式";
+                .LT模式.Items.Item(1) = LangStr(165) '; "呼叫";
             End If
 
             If .LT呼叫类型.Items.Count = 2 Then
                 .LT呼叫类型.Items.Item(0) = LangStr(167) '; "单呼";
-                .LT呼叫类型.Items.Item(1) = LangStr(168) '; "单呼";
+                .LT呼叫类型.Items.Item(1) = LangStr(168) '; "短信";
             End If
         End With
         Forminit = True
         With AF3.LT呼叫类型1
             If .Items.Count = 7 Then '繁体中文有7种
                 .Items.Item(0) = LangStr(167) '; "单呼";
-                .Items.Item(1) = LangStr(168) '; "单呼";
+                .Items.Item(1) = LangStr(168) '; "短信";
                 .Items.Item(2) = LangStr(407) '; "组呼1";
-                .Items.Item(3) = LangStr(408) '; "组呼2";
+                .Items.Item(3) = LangStr(408) '; "呼叫提示";
                 .Items.Item(4) = LangStr(409)
-                .Items.Item(5) = LangStr(410) '告警
-                .Items.Item(6) = LangStr(411) '巡逻
+                .Items.Item(5) = LangStr(410) '遥毙
+                .Items.Item(6) = LangStr(411) '对讲机检查
             End If
         End With
         With AF3.DGV
@@ -566,24 +566,22 @@ Module D_Lang
                 ' CHDI maps a grid row to its channel number. Channel bytes are then read with
                 ' CH(CHI, n).
                 Dim CHI As Integer = CHDI(D)
-                Dim CHP As Integer = 16 + (CHI - 1) * 72
-                Dim CHTY As Byte = CH(CHI, 33) '信道编号 33
                 ' Every row's power cell gets text 245, whatever power the channel stores.
                 AF6数字信道1.DGV1(DLTpower, D).Value = LangStr(245)
 
-                Dim k As Integer = CH(CHI, 48) '报警
+                Dim k As Integer = CH(CHI, 48) '发射联系人
                 If k = 0 Then
                     AF6数字信道1.LBcall.Text = ""
-                    ' Channels with byte 48 equal to 0, and those whose contact (DDint at 50) is
-                    ' 0, show the none text in columns 7 and 8. Other cells are left as they are.
+                    ' Channels whose transmit contact (byte 48) is 0, and those whose receive group
+                    ' (DDint at 50) is 0, show the none text in columns 7 and 8. Other cells are left as they are.
                     AF6数字信道1.DGV1(D发射联系人, D).Value = LangNone
                 Else
                     ' LBcall is a single label rewritten on every pass, so after the loop it
                     ' reflects the last row only. LBcallTY 0 selects text 117.
                     AF6数字信道1.LBcall.Text = LangStr(117 + LBcallTY)
                 End If
-                k = DDint(CH, CHI, 50)  '联系人
-                If k = 0 Then '单呼
+                k = DDint(CH, CHI, 50)  '接收组
+                If k = 0 Then
                     AF6数字信道1.DGV1(D接收组, D).Value = LangNone
                 End If
             Next
@@ -756,7 +754,7 @@ Module D_Lang
         If Dcount > 0 Then
             For D = 0 To Dcount - 1 '33 35 37
                 Dim CHI As Integer = CHAI(D)
-                '01 只收 10 脱网 11 VOLTE
+                '低两位 = 功率级别
                 Dim CHTY As Object = CH(CHI, 33) And 3
 
                 AFCA.DGV(JA功率, D).Value = LangStr(245) '发射功率行 直接改语言文件不好
@@ -838,7 +836,7 @@ Module D_Lang
 
             .LBHangTime.Text = LangStr(359)
             .LBPrioritySweepTimers.Text = LangStr(360)
-            .CKTalkBack.Text = LangStr(364) '复选设自动开始扫描
+            .CKTalkBack.Text = LangStr(364) '回讲
 
             .CKNuisanceDelete.Text = LangStr(365)
             .CKScanLED.Text = LangStr(366)
@@ -878,7 +876,7 @@ Module D_Lang
         '回复信道
         With AFE1扫描.CB回复信道.Items
             If .Count >= 3 Then
-                .Item(0) = LangStr(361) '"无"
+                .Item(0) = LangStr(361) '"当前信道"
                 .Item(1) = LangStr(358) '"指定信道2"
                 .Item(2) = LangStr(362) '"发射信道"
             End If
@@ -1046,7 +1044,7 @@ Module D_Lang
 
         With AFISP
             .BN升级.Text = LangStr(134)
-            .CK结束提示.Text = LangStr(186) '当下载文件失败时警示升级失败
+            .CK结束提示.Text = LangStr(186) '完成时提示
             .CK结束后离开.Text = LangStr(175)
         End With
     End Sub

@@ -124,7 +124,7 @@ End Select
     End With
     End Sub
     
-    '主面板contextmenu 更改名称 Reset/Upgrade program
+    '页面标签右键菜单: 关闭, 关闭其他
     Public Sub LangContextForm()
         With My.Forms.AF.ContextForm
             .Text=""

@@ -567,7 +567,7 @@ LoopNext:
         End If
     End Function
 
-    Public Function DtoML(ByVal D As Byte(), ByVal JJ As Integer, ByVal LNP As Integer, ByVal wn As Integer, ByVal Disp As Boolean) As Boolean '名录转数组
+    Public Function DtoML(ByVal D As Byte(), ByVal JJ As Integer, ByVal LNP As Integer, ByVal wn As Integer, ByVal Disp As Boolean) As Boolean '短信转数组
         Dim NN, j, i, mm, AA, m1 As Integer
         Dim DS As Object
         Errn = 0
@@ -615,7 +615,7 @@ LoopNext:
             CHname(i) = ""
         Next
         ERR1 = 0
-        For j = 0 To 255  '逻辑信道ID号  T10=0X5C01
+        For j = 0 To 255  '信道记录
             P = JJ + j * 72
             DS = Array_string(SC.RR08, P, P + 72 - 1)
             CHtype = D(P + 32)

@@ -39,7 +39,7 @@ Module RWW
 		If Not Runcode Then Return False
 
 		Try
-			' Channel-group records end at byte 8015 (16 + 200 * 40), so the band table starts
+			' Contact records end at byte 8015 (16 + 200 * 40), so the receive-group table starts
 			' right after them at 8016.
 			Runcode = 回存WW04E5()
 		Catch ex As Exception
@@ -107,7 +107,7 @@ Module RWW0
 
 	End Sub
 	'*************************************************************************************
-	'编码\锁定 (M级)
+	'加密密钥 E7 (M级)
 	Public Function 回存WW02_E7() As Boolean
 		Dim II As Integer
 		Dim E7P_Value As Object
@@ -167,7 +167,7 @@ Module RWW0
 			Return False
 		End Try
 	End Function
-	'************************************************************   通道表  (M级)
+	'************************************************************   联系人表 (M级)
 	Public Function 回存WW04() As Boolean
 
 		WWclear(WW04, E4max, E4J, E4n)
@@ -190,7 +190,7 @@ Module RWW0
 		Next
 		Return True
 	End Function
-	'5.5G频段设置******************************************
+	'接收组 E5******************************************
 	Public Function 回存WW04E5() As Boolean
 		WWclear(WW04, E5max, E5J, E5n)
 		Dim E5P_Value As Object
@@ -217,7 +217,7 @@ Module RWW0
 		Next
 		Return True
 	End Function
-	'************************************************************   短信分组表  (M级)
+	'************************************************************   数字告警表 (M级)
 	Public Function 回存WW05() As Boolean
 
 		WWclear(WW05, EMmax, EMJ, EMn)
@@ -227,7 +227,7 @@ Module RWW0
 			Try
 				EMP_Value = EMP(N)
 				P = 16 + N * 48
-				' 分组名称
+				' 告警名称
 				别名回存WW(WW05, P + 0, EMNamebuf(EMP_Value))
 				For M = 32 To 47
 					WW05(P + M) = DataEM(EMP_Value, M)

@@ -83,7 +83,7 @@ Module RWW2
         If Must And (Not Runcode) Then Return False
         ADDEmptyLine(L, Disp)
 
-        '令牌TOKEN
+        '【E5】接收组
         Try
             Runcode = SSww列表E51(L, Disp)
         Catch ex As Exception
@@ -92,7 +92,7 @@ Module RWW2
         If Must And (Not Runcode) Then Return False
         ADDEmptyLine(L, Disp)
 
-        '工控LOGO名称列表
+        '【EM】数字告警
         Try
             Runcode = SSww列表EM1(L, Disp)
         Catch ex As Exception
@@ -168,7 +168,7 @@ Module RWW2
         End Try
         ADDEmptyLine(L, Disp)
 
-        ' 工控机开关机 LOGO
+        '【ML】短信
         Try
             Runcode = SSww列表ML1(L, Disp)
             ADDEmptyLine(L, Disp)
@@ -198,7 +198,7 @@ Module RWW2
         Return True
     End Function
 
-    '【E4】菜单项 10x40 =400 720 1120
+    '【E4】联系人 200x40
     Public Function SSww列表E41(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
@@ -215,13 +215,13 @@ Module RWW2
         Return True
     End Function
 
-    '【E5】TOKEN 12x72
+    '【E5】接收组 32x72
     Public Function SSww列表E51(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
             For i = 0 To E5num - 1
                 s = "04E5" & HEXss(CByte(i + 1)) & " "
-                ' Tokens share WW04 with the E4 items but start at 8016. Token 2 (i=1) spans
+                ' Receive groups share WW04 with the contacts but start at 8016. Group 2 (i=1) spans
                 ' 8088..8159.
                 P = 8016 + i * 72
                 ADDLine(SC.WW04, s, P, P + 72 - 1, L, Disp)
@@ -232,7 +232,7 @@ Module RWW2
         Return True
     End Function
 
-    '【EM】工控LOGO
+    '【EM】数字告警 16x48
     Public Function SSww列表EM1(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
@@ -269,7 +269,7 @@ Module RWW2
         Return True
     End Function
 
-    '【E0】菜单名 10个 10x68 =400H 2B C J1939   
+    '【E0】区域 16x68
     Public Function SSww列表E01(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
@@ -284,7 +284,7 @@ Module RWW2
         Return True
     End Function
 
-    '【E1】菜单名 有限长度，少于32个
+    '【E1】扫描列表 32x90
     Public Function SSww列表E11(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Try
@@ -299,7 +299,7 @@ Module RWW2
         Return True
     End Function
 
-    '【ML】工控LOGO XXXX 所有  废弃
+    '【ML】短信 32x516
     Public Function SSww列表ML1(ByRef L As Integer, Disp As Boolean) As Boolean
         Dim s As String
         Dim Z As Integer
@@ -325,7 +325,7 @@ End Module
 
 Module WWtoE0E1
 
-    '【E0】菜单名 10个 10x68 =400H 2B C J1939   
+    '【E0】区域 16x68
     Public Function ROLDtoE0(ByVal D() As Byte, JJ As Integer, LNP As Integer, wn As Integer) As Boolean
         Dim NN, EE, E As Integer
         Dim EZZ, N As Integer
@@ -347,7 +347,7 @@ Module WWtoE0E1
             '复制名称
             E0Namebuf(EE) = DDtoUniName(D, P, 16)
             E0z(EE) = 1
-            '计算预定义应用安装集合
+            '成员信道
             Try
                 For i = 0 To E - 1
                     NN = Dint(D, P + 36 + i * 2)
@@ -371,7 +371,7 @@ Module WWtoE0E1
         Return True
     End Function
 
-    '【E1】菜单名 有限长度，少于32个
+    '【E1】扫描列表 32x90
     Public Function RoldtoE1(ByVal D() As Byte, JJ As Integer, LNP As Integer, wn As Integer) As Boolean
         Dim EZZ, N, NN As Integer
         Dim E, EE, R As Integer
@@ -389,10 +389,10 @@ Module WWtoE0E1
             For i = 0 To 90
                 Scan(EE, i) = D(P + i)
             Next
-            '菜单名称
+            '扫描列表名称
             E1Namebuf(EE) = DDtoUniName(D, P, 16)
             E1z(EE) = 1
-            '继电器集合为32个,一个字8BIT，留空16个
+            '成员信道, 最多16个
             Try
                 For i = 0 To E - 1
                     NN = Dint(D, P + 58 + i * 2)
@@ -410,8 +410,7 @@ Module WWtoE0E1
             E1Mn(EE) = E
             E1P(EE - 1) = EE
             E1num = E1num + 1
-            '继电器使能
-            '保存工控机时间使能
+            '扫描设置 32..53 存入 Scan
             For R = 32 To 53
                 Scan(EE, R) = D(P + R)
             Next

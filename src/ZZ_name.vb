@@ -25,7 +25,7 @@ Module ZZ_name
 
 
     ''' <summary>
-    ''' 取名称对应的长度，SuperDVR的名称长度是16，
+    ''' 名称的加权长度: 非 ASCII 字符计 2, 其余计 1
     ''' </summary>
     Public Function AliasLengthGet(NS As String, mess As String) As Integer
         Dim L0 As Integer
@@ -52,7 +52,7 @@ Module ZZ_name
     End Function
 
     ''' <summary>
-    ''' 检查长度L=8或16的错误
+    ''' UTF-16 字节数 L 超过 MaxL 时返回 True (失败)
     ''' </summary>
     Public Function Alias长度检查失败(NS As String, ByRef L As Integer, ByRef MaxL As Integer, Mess As String) As Boolean
         Dim DD() As Byte
@@ -91,7 +91,7 @@ Module ZZ_name
 
 
     ''' <summary>
-    ''' CH长度是16，16组
+    ''' 名称以 UTF-16 写入 DD(Z, J..), 不限长度
     ''' </summary>
     Public Sub UpdataNameDD(ByRef DD(,) As Byte, Z As Integer, J As Integer, NS As String)
         Dim II As Integer
@@ -106,7 +106,7 @@ Module ZZ_name
 
 
     ''' <summary>
-    ''' 写名称，最大长度L=16
+    ''' 名称以 UTF-16 写入 D(J..), 不限长度
     ''' </summary>
     Public Sub UpdataNameD(ByRef D() As Byte, J As Integer, NS As String)
         Dim II As Integer
@@ -139,7 +139,7 @@ Module ZZ_name
         End If
     End Sub
     ''' <summary>
-    ''' CH长度是16，16组
+    ''' 名称以 UTF-16 写入 D(P..), 其后填 255 至 L
     ''' </summary>
     Public Sub UpdataName_English1(ByRef D() As Byte, P As Integer, NS As String, L As Integer)
         Dim II As Integer
@@ -191,7 +191,7 @@ Module ZZ_name
 
 
     ''' <summary>
-    ''' 名称回存L=64位
+    ''' 名称回存: 长度 (2字节) 在 P-2, UTF-16 名称在 P, 其后填 255 至 P+510
     ''' </summary>
     Public Sub 别名回存WWML(WW() As Byte, P As Integer, NS As String)
         Dim SS() As Byte
