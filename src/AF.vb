@@ -13,7 +13,7 @@ Public Class AF
     Friend WithEvents NewToolStrip As New ToolStripButton, OpenToolStripButton As New ToolStripButton, SaveToolStripButton As New ToolStripButton
     Friend WithEvents ToolStrip读频 As New ToolStripButton, ToolStrip写频 As New ToolStripButton
     Friend WithEvents TreeView1 As New TreeView, TC As New TabControl, ToolRunMess As New TextBox
-    Friend WithEvents ContextForm As New ContextMenuStrip
+    Friend WithEvents TabContextMenu As New ContextMenuStrip
     Friend WithEvents SerialPort1 As New System.IO.Ports.SerialPort
 
     Public Sub New()
@@ -27,9 +27,9 @@ Public Class AF
         MenuStrip1.Items.AddRange({FileMenu, Setting, MenuProg, ToolMenu, ModelMenuitem, HelpMenu})
         ToolStrip1.Items.AddRange({NewToolStrip, OpenToolStripButton, SaveToolStripButton, ToolStrip读频, ToolStrip写频})
         Toolchinese.Text = "中文" : ToolEnglish.Text = "English"
-        AddHandler ContextForm.Items.Add("").Click, AddressOf TabClose
-        AddHandler ContextForm.Items.Add("").Click, AddressOf TabCloseOther
-        TC.ContextMenuStrip = ContextForm
+        AddHandler TabContextMenu.Items.Add("").Click, AddressOf TabClose
+        AddHandler TabContextMenu.Items.Add("").Click, AddressOf TabCloseOther
+        TC.ContextMenuStrip = TabContextMenu
         TreeView1.Dock = DockStyle.Left : TreeView1.Width = 200
         TC.Dock = DockStyle.Fill
         ToolRunMess.Multiline = True : ToolRunMess.ScrollBars = ScrollBars.Vertical

@@ -153,7 +153,7 @@ Module DCHA模拟信道
     Public Function AF6CHAsetup(ByVal L As Integer) As Boolean
         '操作：传入行号，初始化模拟信道窗体控件状态
         Dim B As Byte, BL As Boolean, BY As Byte
-        Dim Oz1 As Object
+        Dim ScanSN As Object
         Dim EU频率 As Double
         Dim 信道频率 As Double
         Dim Chi As Integer '读取CH内码编号
@@ -218,9 +218,9 @@ Module DCHA模拟信道
             FreqStepKHZ(BY)
 
             Try
-                Oz1 = CH(Chi, 54)
-                .CB扫描列表A.SelectedIndex = Oz1
-                .CK自动开始扫描.Enabled = VBL(Oz1)
+                ScanSN = CH(Chi, 54)
+                .CB扫描列表A.SelectedIndex = ScanSN
+                .CK自动开始扫描.Enabled = VBL(ScanSN)
             Catch ex As Exception
             End Try
             B = CH(Chi, 55)
@@ -312,7 +312,7 @@ Module DCHA模拟信道
     '****************************************************
     '
     Public Function AScan_Listupdata_P4() As Boolean
-		Dim Oz1 As Object
+		Dim ScanSN As Object
         Dim CHN As Integer = CHAI(DGV2RI)
         Dim Str1 As String
         With AFCA
@@ -332,16 +332,16 @@ Module DCHA模拟信道
         End With
         With AFCA
             Try
-                Oz1 = CH(CHN, 54)
+                ScanSN = CH(CHN, 54)
                 ' This model has only one scan list plus "none", so any index above 1 is shown as
                 ' 0.
-                If Oz1 > 1 Then
+                If ScanSN > 1 Then
                     运行记录用时(TVDebug, True, "模拟信道 数据第" & CHN & "列 扫描序号>1! 已修改=0", 0)
-                    Oz1 = 0
+                    ScanSN = 0
                 End If
                 Forminit = True
-                .CB扫描列表A.SelectedIndex = Oz1
-                .CK自动开始扫描.Enabled = VBL(Oz1)
+                .CB扫描列表A.SelectedIndex = ScanSN
+                .CK自动开始扫描.Enabled = VBL(ScanSN)
                 .ToolTip1.SetToolTip(.CB扫描列表A, .CB扫描列表A.SelectedItem) '提示显示具体的数值
             Catch ex As Exception
                 If TVDebug = True Then

@@ -84,7 +84,7 @@ End Select
     Public Sub Lang全部刷新()
         AF_Lang()
         AFMA_Lang()
-        LangContextForm()
+        LangTabContextMenu()
         AF1_Lang()
         AF2_Lang()
         Lang_AF3按键()
@@ -125,8 +125,8 @@ End Select
     End Sub
     
     '页面标签右键菜单: 关闭, 关闭其他
-    Public Sub LangContextForm()
-        With My.Forms.AF.ContextForm
+    Public Sub LangTabContextMenu()
+        With My.Forms.AF.TabContextMenu
             .Text=""
             .Items(0).Text = LangStr(44)
             .Items(1).Text = LangStr(46)

@@ -267,7 +267,7 @@ LoopNext:
         Dim Runng1 As String
         Dim NG(200) As String
         Dim Name, cx, IDX As Object
-        Dim d1, d2, d3, ALLcall As Object
+        Dim d1, d2, d3, CallID As Object
         DtoE4_check = True
         cx0 = 0 : cx1 = 0
         For k = 0 To 199
@@ -297,10 +297,10 @@ LoopNext:
                 i += 1
             End If
 
-            ALLcall = AF1_Setup基本信息.WWtoID(D, P + 32)
+            CallID = AF1_Setup基本信息.WWtoID(D, P + 32)
             ' 16777215 is the 24-bit all-ones value. More than one such record is noted as a
             ' repeat.
-            If ALLcall = E4IDall Then
+            If CallID = E4IDall Then
                 cx1 = cx1 + 1
                 If cx1 > 1 Then
                     NG(i) = "E4 第" & k + 1 & "列, 全呼笔数重复 "
@@ -309,7 +309,7 @@ LoopNext:
             Else
                 ' Only this check changes the result. An ID of 0, or above 16776415 other than
                 ' 16777215, returns False and stops the scan.
-                If ALLcall = 0 Or ALLcall > E4IDmax Then
+                If CallID = 0 Or CallID > E4IDmax Then
                     Runng = " 第" & (k + 1) & "列 ID =0:"
                     运行记录(Disp, True, Runng)
                     DtoE4_check = False

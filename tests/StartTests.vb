@@ -17,7 +17,7 @@ Public Class StartTests
     Public Sub TreeNodesOpenPagesAndTabMenuClosesThem()
         UI(Sub()
                Dim F As AF = Begin()
-               If F.TC.TabPages.Count > 0 Then F.ContextForm.Items(1).PerformClick() : F.ContextForm.Items(0).PerformClick()
+               If F.TC.TabPages.Count > 0 Then F.TabContextMenu.Items(1).PerformClick() : F.TabContextMenu.Items(0).PerformClick()
                Assert.Equal(0, F.TC.TabPages.Count)
                Dim Nodes As New List(Of TreeNode)
                For Each N As TreeNode In F.TreeView1.Nodes(0).Nodes
@@ -33,9 +33,9 @@ Public Class StartTests
                Assert.Equal(14, F.TC.TabPages.Count)
                F.NodeOpen(Nodes(0))
                Assert.Equal(0, F.TC.SelectedIndex)
-               F.ContextForm.Items(1).PerformClick()
+               F.TabContextMenu.Items(1).PerformClick()
                Assert.Equal(1, F.TC.TabPages.Count)
-               F.ContextForm.Items(0).PerformClick()
+               F.TabContextMenu.Items(0).PerformClick()
                Assert.Equal(0, F.TC.TabPages.Count)
            End Sub)
     End Sub
